@@ -1,0 +1,30 @@
+#!/bin/bash
+# 新しいマシンに必要なものを入れて起動する: Mono, MariaDB (スキーマとサンプルデータ), Xvfb, CUPS の PDF プリンター
+set -e
+cd "$(dirname "$0")/.."
+PKGS="mono-complete libmono-i18n4.0-all mariadb-server xvfb xauth x11-utils fonts-ipafont-gothic cups printer-driver-cups-pdf poppler-utils"
+if ! dpkg -s $PKGS >/dev/null 2>&1; then
+    apt-get update
+    DEBIAN_FRONTEND=noninteractive apt-get install -y --no-install-recommends $PKGS
+fi
+# MariaDB
+if ! mysqladmin ping >/dev/null 2>&1; then
+    mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
+    (setsid mysqld_safe >/dev/null 2>&1 &)
+    for i in $(seq 60); do mysqladmin ping >/dev/null 2>&1 && break; sleep 1; done
+fi
+mysql < src/DB/schema.sql
+mysql < src/DB/data.sql
+mysql -e "CREATE USER IF NOT EXISTS 'mate'@'localhost' IDENTIFIED BY 'mate'; GRANT ALL ON MATE.* TO 'mate'@'localhost';"
+# Xvfb (DISPLAY=:99)
+if ! xdpyinfo -display :99 >/dev/null 2>&1; then
+    (setsid Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
+    for i in $(seq 30); do xdpyinfo -display :99 >/dev/null 2>&1 && break; sleep 1; done
+fi
+# CUPS: PDF に印刷するプリンター "PDF" (出力は /var/spool/cups-pdf/ANONYMOUS)
+if ! lpstat -r >/dev/null 2>&1; then
+    mkdir -p /run/cups && (setsid cupsd -f >/dev/null 2>&1 &)
+    for i in $(seq 30); do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
+fi
+lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
+lpadmin -d PDF
