@@ -1360,7 +1360,7 @@ ERR_EXIT:
             CntFP.cnttal_bar_PBar.Refresh()
             If index = intI Then
                 intStart = index * 1000
-                intEnd = gintSYOHN_Max - 1
+                intEnd = gintSYOHN_Max
                 strSQL = FncMakeSQL_複数抽出(intStart, intEnd)
             Else
                 intStart = index * 1000
@@ -1509,6 +1509,7 @@ ERR_EXIT:
         dgvBody.DataSource = gDBTable
         dgvBody.Visible = True
         lbl抽出.Text = Format(dgvBody.RowCount, "#0")
+        Call Sub対象count()
 
         gint出力順位 = 0
         StoreProductOrderRadio.Checked = True
@@ -2038,7 +2039,7 @@ ERR_EXIT:
         Dim strMidasi As String
         Dim mdv0 As DataView
         If KanjiOrderRadio.Checked = True Then
-            gint出力順位 = 2
+            gint出力順位 = 3
             KanjiOrderRadio.ForeColor = Color.Red
 
             If Me.dgvBody.ColumnCount > 0 Then

@@ -23,9 +23,10 @@ Public Module Mod画面操作
 
     'スキーマとサンプルデータの入れ直し
     Public Sub subDB_Reset()
-        Dim prc As Process = Process.Start("sh", "-c ""mysql < src/DB/schema.sql && mysql < src/DB/data.sql""")
-        prc.StartInfo.WorkingDirectory = gstrRoot
+        Dim prc As Process = Process.Start(New ProcessStartInfo("sh", "-c ""mysql < src/DB/schema.sql && mysql < src/DB/data.sql""") With {
+                                           .WorkingDirectory = gstrRoot, .UseShellExecute = False})
         prc.WaitForExit()
+        Assert.Equal(0, prc.ExitCode)
     End Sub
 
     Public Function fncSQL(ByVal strSQL As String) As Object
@@ -71,39 +72,57 @@ Public Module Mod画面操作
         Return frm
     End Function
 
+    ''' <summary>手順: Ready が True になったら Action を 1 回実行する (Ready は止まらないこと)</summary>
+    Public Class 手順
+        Public Ready As Func(Of Boolean)
+        Public Action As Action
+    End Class
+
     '画面を開き、手順を実行する
-    Public Sub subShowDialog(ByVal frm As Form, ByVal ParamArray 手順() As Func(Of Boolean))
-        subRun(Sub() frm.ShowDialog(), 手順)
+    Public Sub subShowDialog(ByVal frm As Form, ByVal ParamArray steps() As 手順)
+        subRun(Sub() frm.ShowDialog(), steps)
     End Sub
 
-    'subModal (画面を開く処理) の間、手順を実行する。手順が残ったまま終わった時や時間切れは失敗
-    Public Sub subRun(ByVal subModal As Action, ByVal ParamArray 手順() As Func(Of Boolean))
-        Dim intStep As Integer = 0
+    'subModal (画面を開く処理) の間、手順を順に実行する。手順が残ったまま終わった時や時間切れは失敗。
+    '手順ごとにタイマーを作り、Action の前に次の手順のタイマーを動かす (Mono のタイマーは自分の Tick の中では動かないので、
+    'Action がモーダルを開いても次の手順が動く)
+    Public Sub subRun(ByVal subModal As Action, ByVal ParamArray steps() As 手順)
+        Dim intDone As Integer = 0
         Dim dtmLimit As Date = Now.AddSeconds(60)
-        Dim tmr As New Timer With {.Interval = 100}
         Dim exErr As Exception = Nothing
-        AddHandler tmr.Tick,
-            Sub()
-                Dim intI As Integer = intStep
-                If intI >= 手順.Length Then Exit Sub
-                If Now > dtmLimit Or exErr IsNot Nothing Then
-                    If exErr Is Nothing Then exErr = New TimeoutException("手順 " & intI & " で時間切れ")
-                    subAll_Close()
-                    Exit Sub
-                End If
-                intStep = intI + 1
-                Try
-                    If 手順(intI)() = False Then intStep = intI
-                Catch ex As Exception
-                    exErr = ex
-                    subAll_Close()
-                End Try
-            End Sub
-        tmr.Start()
+        Dim lstTimer As New List(Of Timer)
+        Dim subStart As Action(Of Integer) = Nothing
+        subStart = Sub(intI)
+                       If intI >= steps.Length Then Exit Sub
+                       Dim tmr As New Timer With {.Interval = 100}
+                       lstTimer.Add(tmr)
+                       AddHandler tmr.Tick,
+                           Sub()
+                               If Now > dtmLimit And exErr Is Nothing Then exErr = New TimeoutException("手順 " & intI & " で時間切れ")
+                               Try
+                                   If exErr IsNot Nothing Then
+                                       tmr.Stop()
+                                       subAll_Close()
+                                   ElseIf steps(intI).Ready() Then
+                                       tmr.Stop()
+                                       intDone = intI + 1
+                                       subStart(intI + 1)
+                                       steps(intI).Action()
+                                   End If
+                               Catch ex As Exception
+                                   exErr = ex
+                                   subAll_Close()
+                               End Try
+                           End Sub
+                       tmr.Start()
+                   End Sub
+        subStart(0)
         subModal()
-        tmr.Dispose()
+        For Each tmr As Timer In lstTimer
+            tmr.Dispose()
+        Next
         If exErr IsNot Nothing Then Throw New Exception("画面操作の失敗: " & exErr.ToString, exErr)
-        Assert.True(intStep >= 手順.Length, "手順 " & intStep & " の前に画面が閉じた")
+        Assert.True(intDone >= steps.Length, "手順 " & intDone & " の前に画面が閉じた")
     End Sub
 
     Private Sub subAll_Close()
@@ -112,14 +131,13 @@ Public Module Mod画面操作
         Next
     End Sub
 
-    '手順: 画面が開き、条件を満たすまで待ってから処理する
-    Public Function fnc手順(Of T As Form)(ByVal fncReady As Func(Of T, Boolean), ByVal subAction As Action(Of T)) As Func(Of Boolean)
-        Return Function()
-                   Dim frm As T = fnc画面(Of T)()
-                   If frm Is Nothing OrElse frm.Visible = False OrElse fncReady(frm) = False Then Return False
-                   subAction(frm)
-                   Return True
-               End Function
+    '手順: 画面が開き、条件を満たしたら処理する
+    Public Function fnc手順(Of T As Form)(ByVal fncReady As Func(Of T, Boolean), ByVal subAction As Action(Of T)) As 手順
+        Return New 手順 With {.Ready = Function()
+                                         Dim frm As T = fnc画面(Of T)()
+                                         Return frm IsNot Nothing AndAlso frm.Visible AndAlso fncReady(frm)
+                                     End Function,
+                            .Action = Sub() subAction(fnc画面(Of T)())}
     End Function
 
     '開いている画面 (無ければ Nothing)
@@ -137,14 +155,46 @@ Public Module Mod画面操作
     End Function
 
     'メッセージが出るのを待ち、文を lstText に入れて応答する
-    Public Function fncMsgBox_応答(ByVal lstText As List(Of String), ByVal intResult As DialogResult) As Func(Of Boolean)
-        Return Function()
-                   Dim frmMsg As Form = fncMsgBox()
-                   If frmMsg Is Nothing Then Return False
-                   lstText.Add(fncMsgBox_Text(frmMsg))
-                   frmMsg.DialogResult = intResult
-                   Return True
-               End Function
+    Public Function fncMsgBox_応答(ByVal lstText As List(Of String), ByVal intResult As DialogResult) As 手順
+        Return New 手順 With {.Ready = Function() fncMsgBox() IsNot Nothing,
+                            .Action = Sub()
+                                          lstText.Add(fncMsgBox_Text(fncMsgBox()))
+                                          fncMsgBox().DialogResult = intResult
+                                      End Sub}
+    End Function
+
+    'ファイル・印刷のダイアログ (Mono では CommonDialog の DialogForm が画面)
+    Public Function fncCommonDialog(Of T As CommonDialog)() As T
+        For Each frm As Form In Application.OpenForms
+            If frm.GetType.Name = "DialogForm" AndAlso frm.Visible Then
+                Dim objDialog As Object = fncField(Of Object)(frm, "owner")
+                If TypeOf objDialog Is T Then Return CType(objDialog, T)
+            End If
+        Next
+        Return Nothing
+    End Function
+
+    Public Function fncField(Of T)(ByVal obj As Object, ByVal strName As String) As T
+        Dim typ As Type = obj.GetType
+        Do Until typ.GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance) IsNot Nothing
+            typ = typ.BaseType
+        Loop
+        Return CType(typ.GetField(strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(obj), T)
+    End Function
+
+    '保存ダイアログを待ち、題名とファイル名を lstInfo に入れて strFile で保存する (Nothing はキャンセル)
+    Public Function fncFileDialog_応答(ByVal strFile As String, Optional ByVal lstInfo As List(Of String) = Nothing) As 手順
+        Return New 手順 With {.Ready = Function() fncCommonDialog(Of FileDialog)() IsNot Nothing,
+                            .Action = Sub()
+                                          Dim dlg As FileDialog = fncCommonDialog(Of FileDialog)()
+                                          If lstInfo IsNot Nothing Then lstInfo.Add(dlg.Title & "|" & fncField(Of ComboBox)(dlg, "fileNameComboBox").Text)
+                                          If strFile Is Nothing Then
+                                              fncField(Of Button)(dlg, "cancelButton").PerformClick()
+                                          Else
+                                              fncField(Of ComboBox)(dlg, "fileNameComboBox").Text = strFile
+                                              fncField(Of Button)(dlg, "openSaveButton").PerformClick()
+                                          End If
+                                      End Sub}
     End Function
 
     'コントロールのキー操作 (KeyDown・KeyUp)
@@ -152,8 +202,13 @@ Public Module Mod画面操作
         GetType(Control).GetMethod(If(blnUp, "OnKeyUp", "OnKeyDown"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(keyData)})
     End Sub
 
-    'フォームの非公開メンバー (デザイナーのコントロール)
-    Public Function fnc部品(Of T)(ByVal frm As Object, ByVal strName As String) As T
-        Return CType(frm.GetType.GetField("_" & strName, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(frm), T)
+    '手順: 一覧の抽出・表示が終わってから処理する
+    Public Function fnc表示後(ByVal subAction As Action(Of Frm商品抽出一覧.mFrm商品抽出一覧)) As 手順
+        Return fnc手順(Of Frm商品抽出一覧.mFrm商品抽出一覧)(Function(f) f.lbl抽出.Text <> "", subAction)
+    End Function
+
+    '一覧の行の "店舗:商品"
+    Public Function fnc行(ByVal frm As Frm商品抽出一覧.mFrm商品抽出一覧) As String
+        Return String.Join(",", frm.dbTable.Rows.Cast(Of DataRow).Select(Function(r) r("TENPO").ToString & ":" & r("CD").ToString))
     End Function
 End Module

@@ -9,17 +9,12 @@ Public Class Test01_一覧を開く
         subDB_Reset()
     End Sub
 
-    '一覧の行の "店舗:商品"
-    Public Shared Function fnc行(ByVal frm As mFrm商品抽出一覧) As String
-        Return String.Join(",", frm.dbTable.Rows.Cast(Of DataRow).Select(Function(r) r("TENPO").ToString & ":" & r("CD").ToString))
-    End Function
-
-    Private Function fnc呼出し例(ByVal strPairs() As String, ByVal ParamArray 手順() As Func(Of Boolean)) As String
+    Private Function fnc呼出し例(ByVal strPairs() As String, ByVal ParamArray steps() As 手順) As String
         Dim swOut As New IO.StringWriter
         Dim twOld As IO.TextWriter = Console.Out
         Console.SetOut(swOut)
         Try
-            subRun(Sub() Mod呼出し例.Main(strPairs), 手順)
+            subRun(Sub() Mod呼出し例.Main(strPairs), steps)
         Finally
             Console.SetOut(twOld)
         End Try
@@ -30,14 +25,13 @@ Public Class Test01_一覧を開く
     Public Sub 呼出し例_三件を表示しF1で三件を返す()
         Dim strRows As String = "", strCount As String = "", strTitle As String = ""
         Dim strOut As String = fnc呼出し例(New String() {"1:1001", "1:1003", "2:2001", "9:9999"},
-            fnc手順(Of mFrm商品抽出一覧)(Function(f) fnc部品(Of Label)(f, "lbl抽出").Text <> "",
-                Sub(f)
-                    strRows = fnc行(f)
-                    strCount = fnc部品(Of Label)(f, "lbl抽出").Text & "/" & fnc部品(Of Label)(f, "lbl対象").Text
-                    strTitle = fnc部品(Of Label)(f, "lblTITLE").Text
-                    Assert.True(fnc部品(Of DataGridView)(f, "dgvBody").Columns.Contains("商品名"))
-                    subKey(f, Keys.F1)
-                End Sub))
+            fnc表示後(Sub(f)
+                          strRows = fnc行(f)
+                          strCount = f.lbl抽出.Text & "/" & f.lbl対象.Text
+                          strTitle = f.lblTITLE.Text
+                          Assert.True(f.dgvBody.Columns.Contains("商品名"))
+                          subKey(f, Keys.F1)
+                      End Sub))
         Assert.Equal("1:1001,1:1003,2:2001", strRows)
         Assert.Equal("3/3", strCount)
         Assert.Equal("商品抽出一覧", strTitle)
