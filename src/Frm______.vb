@@ -140,6 +140,7 @@ Public Class mFrm商品抽出一覧
         gintIniTotalPage = CInt(gobjCommDB.Xml初期設定.XmlTotalPage)
         gintIniDMType = CInt(gobjCommDB.Xml初期設定.XmlDMType)
         gintIniLabelType = CInt(gobjCommDB.Xml初期設定.XmlLABELType)
+        gstrIniプリンター = gobjCommDB.Xml初期設定.Xmlプリンター
 
         'ＩＮＩ設定
         gint画像作成 = 0

@@ -66,12 +66,12 @@ Public Class Rpt商品抽出リスト
         Dim pg As New Page
         Dim sngX As Single = msng左, sngW As Single
 
-        pg.AddText("" & gHeaderTitle, msng左, 25, msng幅, 22, 16, StringAlignment.Center, True)
+        pg.AddText("" & gHeaderTitle, msng左, 25, msng幅, 22, 16, StringAlignment.Center)
         pg.AddText("作成日 " & Format(gobjCommDB.mintSYSDATE, "0000/00/00"), msng左 + msng幅 - 150, 30, 150, 14, 9, StringAlignment.Far)
         For Each intI As Integer In mlstItem
             With mudt項目情報(intI)
                 sngW = .Length * msngRate
-                pg.AddText(Replace(.strName, "*", ""), sngX + 2, 70, sngW - 4, 16, 8, fnc表示位置(.Alignment), True)
+                pg.AddText(Replace(.strName, "*", ""), sngX + 2, 70, sngW - 4, 16, 8, fnc表示位置(.Alignment))
                 sngX = sngX + sngW
             End With
         Next

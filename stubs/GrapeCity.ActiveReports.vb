@@ -37,7 +37,6 @@ Namespace GrapeCity.ActiveReports
             Dim strText As String                '無し (Nothing) は線
             Dim rect As RectangleF
             Dim sngSize As Single
-            Dim blnBold As Boolean
             Dim intAlign As StringAlignment
         End Structure
 
@@ -46,9 +45,8 @@ Namespace GrapeCity.ActiveReports
         Public ReadOnly Property Size As New SizeF(595, 842)
 
         Public Sub AddText(ByVal strText As String, ByVal sngX As Single, ByVal sngY As Single, ByVal sngW As Single, ByVal sngH As Single,
-                           ByVal sngSize As Single, ByVal intAlign As StringAlignment, Optional ByVal blnBold As Boolean = False)
-            Items.Add(New PageItem With {.strText = strText, .rect = New RectangleF(sngX, sngY, sngW, sngH), .sngSize = sngSize,
-                                         .blnBold = blnBold, .intAlign = intAlign})
+                           ByVal sngSize As Single, ByVal intAlign As StringAlignment)
+            Items.Add(New PageItem With {.strText = strText, .rect = New RectangleF(sngX, sngY, sngW, sngH), .sngSize = sngSize, .intAlign = intAlign})
         End Sub
 
         Public Sub AddLine(ByVal sngX1 As Single, ByVal sngY1 As Single, ByVal sngX2 As Single, ByVal sngY2 As Single)
@@ -63,7 +61,7 @@ Namespace GrapeCity.ActiveReports
                         g.DrawLine(penLine, item.rect.Left, item.rect.Top, item.rect.Right, item.rect.Bottom)
                     End Using
                 Else
-                    Using fnt As New Font(gstrFont, item.sngSize, If(item.blnBold, FontStyle.Bold, FontStyle.Regular), GraphicsUnit.World),
+                    Using fnt As New Font(gstrFont, item.sngSize, FontStyle.Regular, GraphicsUnit.World),
                           sf As New StringFormat(StringFormatFlags.NoWrap) With {.Alignment = item.intAlign, .LineAlignment = StringAlignment.Center}
                         g.DrawString(item.strText, fnt, Brushes.Black, item.rect, sf)
                     End Using
@@ -77,7 +75,7 @@ Namespace GrapeCity.ActiveReports
                 If item.strText Is Nothing Then
                     gfx.DrawLine(New XPen(XColors.Black, 0.5), item.rect.Left, item.rect.Top, item.rect.Right, item.rect.Bottom)
                 Else
-                    gfx.DrawString(item.strText, New XFont(gstrFont, item.sngSize, If(item.blnBold, XFontStyleEx.Bold, XFontStyleEx.Regular)),
+                    gfx.DrawString(item.strText, New XFont(gstrFont, item.sngSize),
                                    XBrushes.Black, New XRect(item.rect.X, item.rect.Y, item.rect.Width, item.rect.Height),
                                    New XStringFormat With {.Alignment = CType(item.intAlign, XStringAlignment), .LineAlignment = XLineAlignment.Center})
                 End If
@@ -312,7 +310,7 @@ Namespace GrapeCity.ActiveReports.Export.Pdf.Section
         Implements IFontResolver
 
         Public Function ResolveTypeface(ByVal familyName As String, ByVal bold As Boolean, ByVal italic As Boolean) As FontResolverInfo Implements IFontResolver.ResolveTypeface
-            Return New FontResolverInfo("IPAGothic", bold, False)
+            Return New FontResolverInfo("IPAGothic")
         End Function
 
         Public Function GetFont(ByVal faceName As String) As Byte() Implements IFontResolver.GetFont

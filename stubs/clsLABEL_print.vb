@@ -46,7 +46,7 @@ Namespace clsLABEL_print
 
         Private Sub subLabel_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
             Dim row As DataRow = mdtbLabel.Rows(mintPage)
-            Using fntS As New Font("IPAGothic", 10), fntL As New Font("IPAGothic", 16, FontStyle.Bold)
+            Using fntS As New Font("IPAGothic", 10), fntL As New Font("IPAGothic", 16)
                 e.Graphics.DrawRectangle(Pens.Black, 40, 40, 320, 160)
                 e.Graphics.DrawString("店舗 " & row("TENPO").ToString & "  " & row("CD").ToString, fntS, Brushes.Black, 50, 50)
                 e.Graphics.DrawString(row("NM").ToString, fntL, Brushes.Black, 50, 90)

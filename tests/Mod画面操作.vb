@@ -197,6 +197,45 @@ Public Module Mod画面操作
                                       End Sub}
     End Function
 
+    '印刷ダイアログを待ち、OK (False はキャンセル) を押す
+    Public Function fncPrintDialog_応答(ByVal blnOK As Boolean) As 手順
+        Return New 手順 With {.Ready = Function() fncCommonDialog(Of PrintDialog)() IsNot Nothing,
+                            .Action = Sub() fncField(Of Button)(fncCommonDialog(Of PrintDialog)(), If(blnOK, "accept_button", "cancel_button")).PerformClick()}
+    End Function
+
+    'CUPS の PDF プリンターの出力 (印刷の前に subPrint_Clear)
+    Public Const gstrPRINT As String = "/tmp/mate/PRINT"
+
+    Public Sub subPrint_Clear()
+        For Each strFile As String In IO.Directory.GetFiles(gstrPRINT)
+            IO.File.Delete(strFile)
+        Next
+    End Sub
+
+    '印刷された PDF の文 (出るまで 30 秒待つ。無ければ Nothing)
+    Public Function fncPrint_Text() As String
+        Dim dtmLimit As Date = Now.AddSeconds(30)
+        Do While IO.Directory.GetFiles(gstrPRINT, "*.pdf").Length = 0 And Now < dtmLimit
+            Threading.Thread.Sleep(500)
+        Loop
+        If IO.Directory.GetFiles(gstrPRINT, "*.pdf").Length = 0 Then Return Nothing
+        Threading.Thread.Sleep(1000)
+        Return fncPDF_Text(IO.Directory.GetFiles(gstrPRINT, "*.pdf")(0))
+    End Function
+
+    Public Function fncPDF_Text(ByVal strFile As String) As String
+        Dim prc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & strFile & """ -") With {
+                                           .UseShellExecute = False, .RedirectStandardOutput = True})
+        Dim strText As String = prc.StandardOutput.ReadToEnd()
+        prc.WaitForExit()
+        Return strText
+    End Function
+
+    '文の中の語の並び (見つかった語だけ、出てくる順)
+    Public Function fnc語順(ByVal strText As String, ByVal ParamArray strWords() As String) As String
+        Return String.Join(",", strWords.Where(Function(w) strText.Contains(w)).OrderBy(Function(w) strText.IndexOf(w)))
+    End Function
+
     'コントロールのキー操作 (KeyDown・KeyUp)
     Public Sub subKey(ByVal ctl As Control, ByVal keyData As Keys, Optional ByVal blnUp As Boolean = False)
         GetType(Control).GetMethod(If(blnUp, "OnKeyUp", "OnKeyDown"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(keyData)})

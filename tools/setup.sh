@@ -15,13 +15,15 @@ if ! mysqladmin ping >/dev/null 2>&1; then
 fi
 mysql < src/DB/schema.sql
 mysql < src/DB/data.sql
+mkdir -p /tmp/mate/CSV /tmp/mate/PDF /tmp/mate/LOG /tmp/mate/PRINT
 mysql -e "CREATE USER IF NOT EXISTS 'mate'@'localhost' IDENTIFIED BY 'mate'; GRANT ALL ON MATE.* TO 'mate'@'localhost';"
 # Xvfb (DISPLAY=:99)
 if ! xdpyinfo -display :99 >/dev/null 2>&1; then
     (setsid Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
     for i in $(seq 30); do xdpyinfo -display :99 >/dev/null 2>&1 && break; sleep 1; done
 fi
-# CUPS: PDF に印刷するプリンター "PDF" (出力は /var/spool/cups-pdf/ANONYMOUS)
+# CUPS: PDF に印刷するプリンター "PDF" (出力は /tmp/mate/PRINT、gs の前に tools/cups-pdf-gs.sh)
+sed -i -E "s|^#?Out .*|Out /tmp/mate/PRINT|; s|^#?GhostScript .*|GhostScript $PWD/tools/cups-pdf-gs.sh|" /etc/cups/cups-pdf.conf
 if ! lpstat -r >/dev/null 2>&1; then
     mkdir -p /run/cups && (setsid cupsd -f >/dev/null 2>&1 &)
     for i in $(seq 30); do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
