@@ -100,6 +100,23 @@ Public Class Test03_帳票
     End Sub
 
     <Fact>
+    Public Sub 表示のF9は複数ページを全部印刷する()
+        Dim strPage As String = ""
+        fncSQL("INSERT INTO SYOHN (KAISYA, TENPO, CD, NM, BUMON) SELECT 1, 1, 5000 + seq, CONCAT('商品', seq), 100 FROM seq_1_to_60")
+        subShowDialog(fnc一覧_New(mobjCommDB), fnc表示後(Sub(f) subKey(f, Keys.F5)),
+                      fnc表示中(Sub(f)
+                                 strPage = fncPage_Text(f)
+                                 subKey(f.Viewer1, Keys.F9)
+                             End Sub),
+                      fncPrintDialog_応答(True),
+                      fnc表示後(Sub(f) f.Close()))
+        Assert.Contains("P 1 / 2", strPage)
+        Dim strPrint As String = fncPrint_Text()
+        Assert.Contains("P 1 / 2", strPrint)
+        Assert.Contains("P 2 / 2", strPrint)
+    End Sub
+
+    <Fact>
     Public Sub F6即印字は設定のプリンターにダイアログ無しで印刷する()
         mobjCommDB.Xml初期設定.Xmlプリンター = "PDF"
         subShowDialog(fnc一覧(), fnc表示後(Sub(f)
