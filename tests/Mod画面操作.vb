@@ -187,7 +187,7 @@ Public Module Mod画面操作
         Return New 手順 With {.Ready = Function() fncCommonDialog(Of FileDialog)() IsNot Nothing,
                             .Action = Sub()
                                           Dim dlg As FileDialog = fncCommonDialog(Of FileDialog)()
-                                          If lstInfo IsNot Nothing Then lstInfo.Add(dlg.Title & "|" & fncField(Of ComboBox)(dlg, "fileNameComboBox").Text)
+                                          If lstInfo IsNot Nothing Then lstInfo.Add(dlg.Title & "|" & dlg.InitialDirectory & "|" & fncField(Of ComboBox)(dlg, "fileNameComboBox").Text)
                                           If strFile Is Nothing Then
                                               fncField(Of Button)(dlg, "cancelButton").PerformClick()
                                           Else

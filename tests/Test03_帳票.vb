@@ -158,7 +158,7 @@ Public Class Test03_帳票
                                         End Sub),
                       fncFileDialog_応答(strFile, lstDialog),
                       fnc表示後(Sub(f) f.Close()))
-        Assert.Equal({"テスト一覧ＰＤＦ書出し|テスト一覧_抽出一覧.PDF"}, lstDialog)
+        Assert.Equal({"テスト一覧ＰＤＦ書出し|/tmp/mate/PDF|テスト一覧_抽出一覧.PDF"}, lstDialog)
         Dim strPDF As String = fncPDF_Text(strFile)
         Assert.Contains("テスト一覧", strPDF)
         Assert.Contains("P 1" & vbLf, strPDF)
