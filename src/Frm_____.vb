@@ -223,6 +223,7 @@ Public Class Frmｸﾗｽ設定
         ' クラスマスタチェック
 
         If TxtClass.Text = Nothing Then
+            lblClassNM.Text = ""
             Exit Sub
         End If
 

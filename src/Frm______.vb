@@ -174,6 +174,8 @@ Public Class mFrm商品抽出一覧
 
         gobjSyohn.mcnnMate = gobjCommDB.mcnnMate
         gobjSyohn.mobjcommDB = gobjCommDB
+        gobjsyohnPR.mcnnMate = gobjCommDB.mcnnMate
+        gobjsyohnPR.mobjcommDB = gobjCommDB
 
         gobjClass.mcnnMate = gobjCommDB.mcnnMate
         gobjClass.mobjcommDB = gobjCommDB

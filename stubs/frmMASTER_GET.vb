@@ -25,6 +25,7 @@ Namespace frmMASTER_GET
         Public mblnOutFlag As Boolean
         Public mlngOutCD As Long
         Public WithEvents dgvList As New DataGridView
+        Private mctlFocus As Control          '開いた時にフォーカスのあったコントロール
 
         Public Sub New()
             Me.Text = "マスタ検索"
@@ -41,11 +42,29 @@ Namespace frmMASTER_GET
             Me.Controls.Add(dgvList)
         End Sub
 
-        '表示の度にマスタを読み直す
+        '表示の度にマスタを読み直す。閉じる時はフォーカスを開いた時のコントロールに戻す
+        '(Windows はモーダルを閉じるとフォーカスを戻すが、Mono は戻さない)
         Protected Overrides Sub OnVisibleChanged(ByVal e As EventArgs)
+            If Me.Visible Then
+                mctlFocus = Nothing
+                For Each frm As Form In Application.OpenForms
+                    If frm IsNot Me And mctlFocus Is Nothing Then mctlFocus = fncFocused(frm)
+                Next
+            ElseIf mctlFocus IsNot Nothing Then
+                mctlFocus.Focus()
+            End If
             MyBase.OnVisibleChanged(e)
             If Me.Visible Then subList_Read()
         End Sub
+
+        Private Function fncFocused(ByVal ctlParent As Control) As Control
+            Dim ctlFound As Control
+            For Each ctl As Control In ctlParent.Controls
+                ctlFound = If(ctl.Focused, ctl, fncFocused(ctl))
+                If ctlFound IsNot Nothing Then Return ctlFound
+            Next
+            Return Nothing
+        End Function
 
         Private Sub subList_Read()
             Dim cmd As New OracleCommand

@@ -98,7 +98,7 @@ Public Module Mod画面操作
                        lstTimer.Add(tmr)
                        AddHandler tmr.Tick,
                            Sub()
-                               If Now > dtmLimit And exErr Is Nothing Then exErr = New TimeoutException("手順 " & intI & " で時間切れ")
+                               If Now > dtmLimit And exErr Is Nothing Then exErr = New TimeoutException("手順 " & intI & " で時間切れ (" & String.Join(",", Application.OpenForms.Cast(Of Form).Select(Function(f) f.GetType.Name)) & ")")
                                Try
                                    If exErr IsNot Nothing Then
                                        tmr.Stop()
@@ -239,6 +239,12 @@ Public Module Mod画面操作
     'コントロールのキー操作 (KeyDown・KeyUp)
     Public Sub subKey(ByVal ctl As Control, ByVal keyData As Keys, Optional ByVal blnUp As Boolean = False)
         GetType(Control).GetMethod(If(blnUp, "OnKeyUp", "OnKeyDown"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(keyData)})
+    End Sub
+
+    'Shift を押したままキーを押す (パネルは Shift の KeyDown でキーを切り替える)
+    Public Sub subShiftKey(ByVal ctl As Control, ByVal keyData As Keys)
+        subKey(ctl, Keys.ShiftKey Or Keys.Shift)
+        subKey(ctl, keyData Or Keys.Shift)
     End Sub
 
     '手順: 一覧の抽出・表示が終わってから処理する

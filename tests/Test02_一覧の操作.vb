@@ -149,7 +149,7 @@ Public Class Test02_一覧の操作
                                  lstKey.Add(fncキー9(f) & ":" & Application.OpenForms.Count)
                                  subKey(f, Keys.ShiftKey Or Keys.Shift)
                                  lstKey.Add(fncキー9(f))
-                                 subKey(f, Keys.F9 Or Keys.Shift)
+                                 subShiftKey(f, Keys.F9)
                              End Sub),
                       fnc手順(Of Frmﾚﾎﾟｰﾄ設定)(Function(f) f.lblMemo.Text <> "",
                                             Sub(f)
