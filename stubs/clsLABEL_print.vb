@@ -46,11 +46,12 @@ Namespace clsLABEL_print
 
         Private Sub subLabel_PrintPage(ByVal sender As Object, ByVal e As PrintPageEventArgs)
             Dim row As DataRow = mdtbLabel.Rows(mintPage)
-            Using fntS As New Font("IPAGothic", 10), fntL As New Font("IPAGothic", 16)
-                e.Graphics.DrawRectangle(Pens.Black, 40, 40, 320, 160)
-                e.Graphics.DrawString("店舗 " & row("TENPO").ToString & "  " & row("CD").ToString, fntS, Brushes.Black, 50, 50)
-                e.Graphics.DrawString(row("NM").ToString, fntL, Brushes.Black, 50, 90)
-                e.Graphics.DrawString("売価 " & Format(row("BAIKA"), "#,##0") & " 円", fntL, Brushes.Black, 50, 140)
+            e.Graphics.PageUnit = GraphicsUnit.Point
+            Using fntS As New Font("IPAGothic", 10, FontStyle.Regular, GraphicsUnit.World), fntL As New Font("IPAGothic", 16, FontStyle.Regular, GraphicsUnit.World)
+                e.Graphics.DrawRectangle(Pens.Black, 30, 30, 240, 110)
+                e.Graphics.DrawString("店舗 " & row("TENPO").ToString & "  " & row("CD").ToString, fntS, Brushes.Black, 40, 40)
+                e.Graphics.DrawString(row("NM").ToString, fntL, Brushes.Black, 40, 65)
+                e.Graphics.DrawString("売価 " & Format(row("BAIKA"), "#,##0") & " 円", fntL, Brushes.Black, 40, 100)
             End Using
             mintPage = mintPage + 1
             e.HasMorePages = mintPage < mdtbLabel.Rows.Count
