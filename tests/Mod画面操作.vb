@@ -257,3 +257,20 @@ Public Module Mod画面操作
         Return String.Join(",", frm.dbTable.Rows.Cast(Of DataRow).Select(Function(r) r("TENPO").ToString & ":" & r("CD").ToString))
     End Function
 End Module
+
+''' <summary>テストの基底: サンプルデータを入れ直し、設定と DB を開いた CommDB を用意し、印刷の出力を空にする</summary>
+Public MustInherit Class Test基底
+    Implements IDisposable
+
+    Protected mobjCommDB As clsCommDB.mclsCommDB
+
+    Public Sub New()
+        subDB_Reset()
+        mobjCommDB = fncCommDB_Open()
+        subPrint_Clear()
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        mobjCommDB.mcnnMate.Close()
+    End Sub
+End Class

@@ -5,19 +5,8 @@ Imports Frm商品抽出一覧.Mod商品抽出一覧_Main
 '一覧の他の開き方、対象の印、並び順、キー、戻る
 '********************************************************************************
 Public Class Test02_一覧の操作
-    Implements IDisposable
-
-    Private mobjCommDB As clsCommDB.mclsCommDB
+    Inherits Test基底
     Private Shared mstrAll() As String = {"1:1001", "1:1002", "1:1003", "1:1004", "2:2001"}
-
-    Public Sub New()
-        subDB_Reset()
-        mobjCommDB = fncCommDB_Open()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjCommDB.mcnnMate.Close()
-    End Sub
 
     <Fact>
     Public Sub 組無しは店舗1部門100の全商品()

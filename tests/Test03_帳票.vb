@@ -5,21 +5,9 @@ Imports Frm商品抽出一覧.Mod商品抽出一覧_Main
 'F5 表示、F6 即印字、F7 ＰＤＦ: 帳票 Rpt商品抽出リスト とその出力
 '********************************************************************************
 Public Class Test03_帳票
-    Implements IDisposable
-
-    Private mobjCommDB As clsCommDB.mclsCommDB
+    Inherits Test基底
     Private Shared mstrNames() As String = {"食パン", "緑茶", "ボールペン", "ヨーグルト", "牛乳", "カップ麺"}
     Private Const mstrLOG As String = "/tmp/mate/LOG/MATE.log"
-
-    Public Sub New()
-        subDB_Reset()
-        mobjCommDB = fncCommDB_Open()
-        subPrint_Clear()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjCommDB.mcnnMate.Close()
-    End Sub
 
     '6 件のうち 緑茶・ボールペン・ヨーグルト・牛乳 (店舗 2) が対象の一覧
     Private Function fnc一覧() As mFrm商品抽出一覧

@@ -4,19 +4,11 @@ Imports Frm商品抽出一覧
 'F8 ＣＳＶ
 '********************************************************************************
 Public Class Test04_CSV
-    Implements IDisposable
-
-    Private mobjCommDB As clsCommDB.mclsCommDB
+    Inherits Test基底
     Private mstrFile As String = IO.Path.Combine(IO.Path.GetTempPath, "商品抽出リスト_test.csv")
 
     Public Sub New()
-        subDB_Reset()
-        mobjCommDB = fncCommDB_Open()
         IO.File.Delete(mstrFile)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjCommDB.mcnnMate.Close()
     End Sub
 
     'F8 でファイルを選び (strFile、Nothing はキャンセル)、パネルのメッセージとメッセージボックスの文を返す

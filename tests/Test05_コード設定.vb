@@ -6,18 +6,7 @@ Imports Frm商品抽出一覧.Mod商品抽出一覧_Main
 'Shift+F9 ﾚﾎｰﾄ設定、Shift+F10 ｸﾗｽ設定 (対象商品の商品マスタ・履歴・送信の書込み)
 '********************************************************************************
 Public Class Test05_コード設定
-    Implements IDisposable
-
-    Private mobjCommDB As clsCommDB.mclsCommDB
-
-    Public Sub New()
-        subDB_Reset()
-        mobjCommDB = fncCommDB_Open()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjCommDB.mcnnMate.Close()
-    End Sub
+    Inherits Test基底
 
     '4 件のうち 1:1003 と 2:1001 が対象
     Private Function fnc一覧() As mFrm商品抽出一覧

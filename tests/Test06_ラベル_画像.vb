@@ -4,19 +4,7 @@ Imports Frm商品抽出一覧
 'F9 ラベル印、F4 画像作成
 '********************************************************************************
 Public Class Test06_ラベル_画像
-    Implements IDisposable
-
-    Private mobjCommDB As clsCommDB.mclsCommDB
-
-    Public Sub New()
-        subDB_Reset()
-        mobjCommDB = fncCommDB_Open()
-        subPrint_Clear()
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        mobjCommDB.mcnnMate.Close()
-    End Sub
+    Inherits Test基底
 
     '5 件のうち 2:2001・1:1002・1:1004 が対象 (一覧は店舗・商品順)
     Private Function fnc一覧() As mFrm商品抽出一覧
