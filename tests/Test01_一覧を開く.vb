@@ -1,4 +1,5 @@
 Imports Frm商品抽出一覧
+Imports Frm商品抽出一覧.Mod商品抽出一覧_Main
 
 '********************************************************************************
 '店舗・商品の組を渡して一覧を開く (呼出し例の通り)
@@ -12,6 +13,10 @@ Public Class Test01_一覧を開く
     Private Function fnc呼出し例(ByVal strPairs() As String, ByVal ParamArray steps() As 手順) As String
         Dim swOut As New IO.StringWriter
         Dim twOld As IO.TextWriter = Console.Out
+        '前のテストが残した一覧の状態を、呼出し例を新しく起動した時と同じにする
+        gblnSELECT_有効 = False
+        gblnSyohn_Multi = False
+        gintSyohnTenpoLock = 0
         Console.SetOut(swOut)
         Try
             subRun(Sub() Mod呼出し例.Main(strPairs), steps)

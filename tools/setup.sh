@@ -19,6 +19,7 @@ mkdir -p /tmp/mate/CSV /tmp/mate/PDF /tmp/mate/LOG /tmp/mate/PRINT
 mysql -e "CREATE USER IF NOT EXISTS 'mate'@'localhost' IDENTIFIED BY 'mate'; GRANT ALL ON MATE.* TO 'mate'@'localhost';"
 # Xvfb (DISPLAY=:99)
 if ! xdpyinfo -display :99 >/dev/null 2>&1; then
+    pgrep -x Xvfb >/dev/null || rm -f /tmp/.X99-lock /tmp/.X11-unix/X99
     (setsid Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
     for i in $(seq 30); do xdpyinfo -display :99 >/dev/null 2>&1 && break; sleep 1; done
 fi
