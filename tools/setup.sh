@@ -25,9 +25,9 @@ if ! xdpyinfo -display :99 >/dev/null 2>&1; then
 fi
 # CUPS: PDF に印刷するプリンター "PDF" (出力は /tmp/mate/PRINT、gs の前に tools/cups-pdf-gs.sh)
 sed -i -E "s|^#?Out .*|Out /tmp/mate/PRINT|; s|^#?GhostScript .*|GhostScript $PWD/tools/cups-pdf-gs.sh|" /etc/cups/cups-pdf.conf
-if ! lpstat -r >/dev/null 2>&1; then
+if ! lpstat -r 2>/dev/null | grep -q "scheduler is running"; then
     mkdir -p /run/cups && (setsid cupsd -f >/dev/null 2>&1 &)
-    for i in $(seq 30); do lpstat -r >/dev/null 2>&1 && break; sleep 1; done
+    for i in $(seq 30); do lpstat -r 2>/dev/null | grep -q "scheduler is running" && break; sleep 1; done
 fi
 lpstat -p PDF >/dev/null 2>&1 || lpadmin -p PDF -E -v cups-pdf:/ -m lsb/usr/cups-pdf/CUPS-PDF_opt.ppd
 lpadmin -d PDF
