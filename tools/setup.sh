@@ -10,7 +10,7 @@ fi
 # MariaDB
 if ! mysqladmin ping >/dev/null 2>&1; then
     mkdir -p /run/mysqld && chown mysql:mysql /run/mysqld
-    (setsid mysqld_safe >/tmp/mysqld_safe.log 2>&1 &)
+    (setsid mariadbd --user=mysql >/tmp/mariadbd.log 2>&1 &)
     for i in $(seq 60); do mysqladmin ping >/dev/null 2>&1 && break; sleep 1; done
 fi
 mysql < src/DB/schema.sql
