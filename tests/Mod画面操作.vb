@@ -225,7 +225,7 @@ Public Module Mod画面操作
 
     Public Function fncPDF_Text(ByVal strFile As String) As String
         Dim prc As Process = Process.Start(New ProcessStartInfo("pdftotext", "-layout """ & strFile & """ -") With {
-                                           .UseShellExecute = False, .RedirectStandardOutput = True})
+                                           .UseShellExecute = False, .RedirectStandardOutput = True, .StandardOutputEncoding = Text.Encoding.UTF8})
         Dim strText As String = prc.StandardOutput.ReadToEnd()
         prc.WaitForExit()
         Return strText

@@ -1,6 +1,7 @@
 #!/bin/bash
 # 新しいマシンに必要なものを入れて起動する: Mono, MariaDB (スキーマとサンプルデータ), Xvfb, CUPS の PDF プリンター
 set -e
+export LANG=C.UTF-8
 cd "$(dirname "$0")/.."
 PKGS="mono-complete libmono-i18n4.0-all mariadb-server xvfb xauth x11-utils fonts-ipafont-gothic cups printer-driver-cups-pdf poppler-utils"
 if ! dpkg -s $PKGS >/dev/null 2>&1; then

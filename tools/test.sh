@@ -1,6 +1,7 @@
 #!/bin/bash
 # テスト: 必要なものを入れて起動し (tools/setup.sh)、ビルドして xunit のテストを Mono で実行する
 set -e
+export LANG=C.UTF-8
 cd "$(dirname "$0")/.."
 bash tools/setup.sh
 export DISPLAY=:99 MONO_IOMAP=all

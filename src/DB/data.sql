@@ -1,5 +1,6 @@
 -- サンプルデータ (会社 1、店舗 1 と 2)
 USE MATE;
+SET NAMES utf8mb4;
 INSERT INTO TENPO VALUES (1, 1, '本店'), (1, 2, '駅前店');
 INSERT INTO BUMON VALUES (1, 100, '日配'), (1, 200, '飲料'), (1, 300, '文具');
 INSERT INTO MAKER VALUES (1, 10, '北海乳業'), (1, 20, '東京製パン'), (1, 30, '静岡茶園'), (1, 40, '文具工業');
