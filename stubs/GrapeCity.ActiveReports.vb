@@ -42,7 +42,7 @@ Namespace GrapeCity.ActiveReports
 
         Public Const gstrFont As String = "IPAGothic"
         Public ReadOnly Property Items As New List(Of PageItem)
-        Public ReadOnly Property Size As New SizeF(595, 842)
+        Public Shared ReadOnly Size As New SizeF(595, 842)
 
         Public Sub AddText(ByVal strText As String, ByVal sngX As Single, ByVal sngY As Single, ByVal sngW As Single, ByVal sngH As Single,
                            ByVal sngSize As Single, ByVal intAlign As StringAlignment)
@@ -199,7 +199,7 @@ Namespace GrapeCity.ActiveReports.Viewer.Win
         End Sub
 
         Friend Sub subRefresh()
-            Me.AutoScrollMinSize = New Size(CInt(595 * ReportViewer.Zoom * 96 / 72) + 20, CInt(842 * ReportViewer.Zoom * 96 / 72) + Toolbar.ToolStrip.Height + 20)
+            Me.AutoScrollMinSize = New Size(CInt(Page.Size.Width * ReportViewer.Zoom * 96 / 72) + 20, CInt(Page.Size.Height * ReportViewer.Zoom * 96 / 72) + Toolbar.ToolStrip.Height + 20)
             Me.Invalidate()
         End Sub
 
@@ -209,7 +209,7 @@ Namespace GrapeCity.ActiveReports.Viewer.Win
             If mdoc Is Nothing OrElse mdoc.Pages.Count = 0 Then Exit Sub
             e.Graphics.TranslateTransform(AutoScrollPosition.X + 10, AutoScrollPosition.Y + Toolbar.ToolStrip.Height + 10)
             e.Graphics.ScaleTransform(ReportViewer.Zoom * e.Graphics.DpiX / 72, ReportViewer.Zoom * e.Graphics.DpiY / 72)
-            e.Graphics.FillRectangle(Brushes.White, 0, 0, 595, 842)
+            e.Graphics.FillRectangle(Brushes.White, New RectangleF(PointF.Empty, Page.Size))
             mdoc.Pages(Math.Min(Math.Max(ReportViewer.CurrentPage, 1), mdoc.Pages.Count) - 1).Draw(e.Graphics)
         End Sub
 
@@ -294,8 +294,8 @@ Namespace GrapeCity.ActiveReports.Export.Pdf.Section
             Using pdf As New PdfDocument
                 For Each pg As Page In document.Pages
                     Dim pdfPage As PdfPage = pdf.AddPage()
-                    pdfPage.Width = XUnit.FromPoint(pg.Size.Width)
-                    pdfPage.Height = XUnit.FromPoint(pg.Size.Height)
+                    pdfPage.Width = XUnit.FromPoint(Page.Size.Width)
+                    pdfPage.Height = XUnit.FromPoint(Page.Size.Height)
                     Using gfx As XGraphics = XGraphics.FromPdfPage(pdfPage)
                         pg.DrawPdf(gfx)
                     End Using
