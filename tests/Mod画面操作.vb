@@ -238,7 +238,12 @@ Public Module Mod画面操作
 
     'コントロールのキー操作 (KeyDown・KeyUp)
     Public Sub subKey(ByVal ctl As Control, ByVal keyData As Keys, Optional ByVal blnUp As Boolean = False)
-        GetType(Control).GetMethod(If(blnUp, "OnKeyUp", "OnKeyDown"), BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, New Object() {New KeyEventArgs(keyData)})
+        subInvoke(ctl, If(blnUp, "OnKeyUp", "OnKeyDown"), New KeyEventArgs(keyData))
+    End Sub
+
+    'コントロールの非公開の On…・Process… を呼ぶ (キー・クリック・フォーカスの操作)
+    Public Sub subInvoke(ByVal ctl As Control, ByVal strMethod As String, ByVal ParamArray args() As Object)
+        ctl.GetType.GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, args)
     End Sub
 
     'Shift を押したままキーを押す (パネルは Shift の KeyDown でキーを切り替える)

@@ -74,7 +74,7 @@ Public Class Test02_一覧の操作
 
     '対象のチェックボックスのクリック
     Private Sub sub対象_Click(ByVal frm As mFrm商品抽出一覧, ByVal intRow As Integer)
-        GetType(DataGridView).GetMethod("OnCellClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(frm.dgvBody, {New DataGridViewCellEventArgs(0, intRow)})
+        subInvoke(frm.dgvBody, "OnCellClick", New DataGridViewCellEventArgs(0, intRow))
     End Sub
 
     <Fact>

@@ -1,4 +1,3 @@
-Imports System.Reflection
 Imports Frm商品抽出一覧
 Imports Frm商品抽出一覧.Mod商品抽出一覧_Main
 
@@ -23,10 +22,6 @@ Public Class Test05_コード設定
             fncSQL("SELECT COUNT(*) FROM SYOHNPR WHERE PR_PGMID = '抽出一覧' AND PR_TANTO = 7"),
             fncSQL("SELECT COUNT(*) FROM SOUSIN WHERE KBN = 1")})
     End Function
-
-    Private Sub subEvent(ByVal ctl As Control, ByVal strMethod As String)
-        GetType(Control).GetMethod(strMethod, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(ctl, {EventArgs.Empty})
-    End Sub
 
     <Fact>
     Public Sub ﾚﾎｰﾄ設定は対象商品のレポートを書き履歴と送信を足す()
@@ -104,7 +99,7 @@ Public Class Test05_コード設定
                                           Sub(f)
                                               For Each strCode As String In {"1", "", "99", "3"}
                                                   f.TxtClass.Text = strCode
-                                                  subEvent(f.TxtClass, "OnLostFocus")
+                                                  subInvoke(f.TxtClass, "OnLostFocus", EventArgs.Empty)
                                                   lstName.Add(f.lblClassNM.Text)
                                               Next
                                               subKey(f, Keys.F12)
@@ -129,15 +124,15 @@ Public Class Test05_コード設定
                                                               Sub(f)
                                                                   lstList.Add(String.Join(",", f.dgvList.Rows.Cast(Of DataGridViewRow).Select(Function(r) r.Cells(0).Value & r.Cells(1).Value)))
                                                                   f.dgvList.CurrentCell = f.dgvList.Rows(1).Cells(0)
-                                                                  GetType(DataGridView).GetMethod("OnCellDoubleClick", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f.dgvList, {New DataGridViewCellEventArgs(0, 1)})
+                                                                  subInvoke(f.dgvList, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 1))
                                                               End Sub),
                       fnc手順(Of Frmｸﾗｽ設定)(Function(f) fnc画面(Of frmMASTER_GET.mfrmMASTER_GET)() Is Nothing AndAlso f.lblClassNM.Text <> "",
                                           Sub(f)
                                               lstList.Add(f.TxtClass.Text & ":" & f.lblClassNM.Text)
-                                              subEvent(f.TxtClass, "OnDoubleClick")
+                                              subInvoke(f.TxtClass, "OnDoubleClick", EventArgs.Empty)
                                           End Sub),
                       fnc手順(Of frmMASTER_GET.mfrmMASTER_GET)(Function(f) f.dgvList.RowCount > 0,
-                                                              Sub(f) GetType(Form).GetMethod("ProcessCmdKey", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, {New Message, Keys.Escape})),
+                                                              Sub(f) subInvoke(f, "ProcessCmdKey", New Message, Keys.Escape)),
                       fnc手順(Of Frmｸﾗｽ設定)(Function(f) fnc画面(Of frmMASTER_GET.mfrmMASTER_GET)() Is Nothing,
                                           Sub(f)
                                               lstList.Add(f.TxtClass.Text & ":" & gFrmMS_Get.mblnOutFlag)
