@@ -3,7 +3,7 @@
 set -e
 export LANG=C.UTF-8
 cd "$(dirname "$0")/.."
-PKGS="mono-complete libmono-i18n4.0-all mariadb-server xvfb xauth x11-utils fonts-ipafont-gothic cups printer-driver-cups-pdf poppler-utils"
+PKGS="mono-complete libmono-i18n4.0-all mariadb-server xvfb xauth x11-utils openbox fonts-ipafont-gothic cups printer-driver-cups-pdf poppler-utils"
 if ! dpkg -s $PKGS >/dev/null 2>&1; then
     apt-get update
     DEBIAN_FRONTEND=noninteractive apt-get install -y --no-install-recommends $PKGS
@@ -23,6 +23,11 @@ if ! xdpyinfo -display :99 >/dev/null 2>&1; then
     pgrep -x Xvfb >/dev/null || rm -f /tmp/.X99-lock /tmp/.X11-unix/X99
     (setsid Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
     for i in $(seq 30); do xdpyinfo -display :99 >/dev/null 2>&1 && break; sleep 1; done
+fi
+# ウィンドウマネージャー openbox (デスクトップと同じく、開いた画面がアクティブになる)
+if ! pgrep -r R,S,D -x openbox >/dev/null; then
+    (DISPLAY=:99 setsid openbox >/dev/null 2>&1 &)
+    for i in $(seq 30); do xprop -display :99 -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id" && break; sleep 1; done
 fi
 # CUPS: PDF に印刷するプリンター "PDF" (出力は /tmp/mate/PRINT、gs の前に tools/cups-pdf-gs.sh)
 sed -i -E "s|^#?Out .*|Out /tmp/mate/PRINT|; s|^#?GhostScript .*|GhostScript $PWD/tools/cups-pdf-gs.sh|" /etc/cups/cups-pdf.conf
