@@ -132,8 +132,9 @@ Public Class mFrmRptPrint
 
                 End If
 
-                ' Close does not end this method, so the log line after it still runs.
-                Me.Close()
+                ' DialogResult ends this modal form; Close would not under Mono while the list is the active
+                ' form. It does not end this method, so the log line after it still runs.
+                Me.DialogResult = DialogResult.Cancel
 
                 gobjCommDB.psbログ出力("商品抽出一覧,商品抽出リスト即印字 ,文書管理連番 :" & Format(gobjCommDB.mintPrintSEQ_999, "00000000") & ",担当者 : " & Format(glngIni担当者, "000000000000"))
             Case 3 'PDF
@@ -146,7 +147,7 @@ Public Class mFrmRptPrint
                 ' the designer.
                 PdfExport1.Export(rptSMP_MS.Document, gobjCommDB.mstrCSV_Write_File_Name)
 
-                Me.Close()
+                Me.DialogResult = DialogResult.Cancel
                 gobjCommDB.psbログ出力("商品抽出一覧,商品抽出リストＰＤＦ ,文書管理連番 :" & Format(gobjCommDB.mintPrintSEQ_999, "00000000") & ",担当者 : " & Format(glngIni担当者, "000000000000"))
 
         End Select

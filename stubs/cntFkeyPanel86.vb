@@ -80,11 +80,13 @@ Namespace cntFkeyPanel86
             End Select
         End Sub
 
-        '押されたキー (表示中の 1～12) が使用可能ならイベントを上げる
+        '押されたキー (表示中の 1～12) が使用可能ならイベントを上げ、処理が終わればフォーカスをパネルに戻す
+        '(Windows はモーダルを閉じるとフォーカスを戻すが、Mono はウィンドウマネージャーがアクティブにする前に閉じた画面の後では戻さない)
         Public Sub cntFkey_Down_Chk(ByVal intKey As Integer)
             Dim intK As Integer = intKey + (mintSet - 1) * 12
             If intK >= 1 And intK <= 24 AndAlso mcntFPintF_FUNC(intK) Then
                 RaiseEvent cntFkey_Down(intK)
+                Me.Focus()
             End If
         End Sub
 

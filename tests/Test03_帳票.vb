@@ -25,6 +25,15 @@ Public Class Test03_帳票
         Return fnc手順(Of mFrmRptPrint)(Function(f) f.Viewer1.Document IsNot Nothing AndAlso f.Viewer1.Document.Pages.Count > 0, subAction)
     End Function
 
+    '手順: 帳票の画面が閉じて一覧に戻ったら (残ると時間切れ)、一覧がキーを受けられることを確かめて閉じる
+    Private Function fnc一覧に戻る() As 手順
+        Return fnc手順(Of mFrm商品抽出一覧)(Function(f) fnc画面(Of mFrmRptPrint)() Is Nothing,
+                                          Sub(f)
+                                              Assert.True(f.ContainsFocus, "一覧にフォーカスが無い")
+                                              f.Close()
+                                          End Sub)
+    End Function
+
     <Fact>
     Public Sub F5表示は1ページ目を表示しF1で閉じる()
         Dim strPage As String = ""
@@ -111,9 +120,8 @@ Public Class Test03_帳票
                                             f.KanjiOrderRadio.Checked = True
                                             f.dgvBody.ClearSelection()
                                             subKey(f, Keys.F6)
-                                            Assert.Null(fnc画面(Of mFrmRptPrint))
-                                            f.Close()
-                                        End Sub))
+                                        End Sub),
+                      fnc一覧に戻る())
         Dim strPrint As String = fncPrint_Text()
         Assert.Contains("P 1" & vbLf, strPrint)
         Assert.Equal("ボールペン,ヨーグルト,牛乳,緑茶", fnc語順(strPrint, mstrNames))
@@ -127,10 +135,7 @@ Public Class Test03_帳票
         mobjCommDB.Xml初期設定.Xmlプリンター = strPrinter
         subShowDialog(fnc一覧(), fnc表示後(Sub(f) subKey(f, Keys.F6)),
                       fncPrintDialog_応答(False),
-                      fnc表示後(Sub(f)
-                                 Assert.Null(fnc画面(Of mFrmRptPrint))
-                                 f.Close()
-                             End Sub))
+                      fnc一覧に戻る())
         Assert.Empty(IO.Directory.GetFiles(gstrPRINT))
     End Sub
 
@@ -145,7 +150,7 @@ Public Class Test03_帳票
                                             subKey(f, Keys.F7)
                                         End Sub),
                       fncFileDialog_応答(strFile, lstDialog),
-                      fnc表示後(Sub(f) f.Close()))
+                      fnc一覧に戻る())
         Assert.Equal({"テスト一覧ＰＤＦ書出し|/tmp/mate/PDF|テスト一覧_抽出一覧.PDF"}, lstDialog)
         Dim strPDF As String = fncPDF_Text(strFile)
         Assert.Contains("テスト一覧", strPDF)
