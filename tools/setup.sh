@@ -18,17 +18,21 @@ mysql < src/DB/schema.sql
 mysql < src/DB/data.sql
 mkdir -p /tmp/mate/CSV /tmp/mate/PDF /tmp/mate/LOG /tmp/mate/PRINT
 mysql -e "CREATE USER IF NOT EXISTS 'mate'@'localhost' IDENTIFIED BY 'mate'; GRANT ALL ON MATE.* TO 'mate'@'localhost';"
-# Xvfb (DISPLAY=:99)
+# Xvfb (DISPLAY=:99)、-noreset: 最後のクライアントが切れてもリセットしない (openbox の接続中に落ちない)
 if ! xdpyinfo -display :99 >/dev/null 2>&1; then
     pgrep -x Xvfb >/dev/null || rm -f /tmp/.X99-lock /tmp/.X11-unix/X99
-    (setsid Xvfb :99 -screen 0 1280x1024x24 >/dev/null 2>&1 &)
+    (setsid Xvfb :99 -noreset -screen 0 1280x1024x24 >/dev/null 2>&1 &)
     for i in $(seq 30); do xdpyinfo -display :99 >/dev/null 2>&1 && break; sleep 1; done
 fi
 # ウィンドウマネージャー openbox (デスクトップと同じく、開いた画面がアクティブになる)
-if ! pgrep -r R,S,D -x openbox >/dev/null; then
-    (DISPLAY=:99 setsid openbox >/dev/null 2>&1 &)
-    for i in $(seq 30); do xprop -display :99 -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id" && break; sleep 1; done
-fi
+# 先に起動した Xvfb はリセットで openbox を落とすことがあるので、動いていなければ起動し直す
+fncWm() { pgrep -r R,S,D -x openbox >/dev/null && xprop -display :99 -root _NET_SUPPORTING_WM_CHECK 2>/dev/null | grep -q "window id"; }
+for i in $(seq 30); do
+    fncWm && break
+    pgrep -r R,S,D -x openbox >/dev/null || (DISPLAY=:99 setsid openbox >/dev/null 2>&1 &)
+    sleep 1
+done
+fncWm || { echo "ウィンドウマネージャー openbox が :99 で起動しない" >&2; exit 1; }
 # CUPS: PDF に印刷するプリンター "PDF" (出力は /tmp/mate/PRINT、gs の前に tools/cups-pdf-gs.sh)
 sed -i -E "s|^#?Out .*|Out /tmp/mate/PRINT|; s|^#?GhostScript .*|GhostScript $PWD/tools/cups-pdf-gs.sh|" /etc/cups/cups-pdf.conf
 if ! lpstat -r 2>/dev/null | grep -q "scheduler is running"; then
