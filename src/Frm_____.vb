@@ -87,7 +87,7 @@ Public Class Frmｸﾗｽ設定
         tempMsg5 = "クラス設定を確定してもよいですか？"
         tempMsg6 = ",クラス設定"
 
-        lngClss = CType(TxtClass.Text, Integer)
+        lngClss = CType(Val(TxtClass.Text), Integer)
         ret1 = MessageBox.Show(tempMsg1 & vbCrLf & vbCrLf & tempMsg2 & vbCrLf & vbCrLf & tempMsg3, "確認", MessageBoxButtons.YesNo,
                          MessageBoxIcon.Exclamation, MessageBoxDefaultButton.Button2)
 
@@ -139,7 +139,7 @@ Public Class Frmｸﾗｽ設定
 
         intMAX = gDBTable.Rows.Count - 1
 
-        lngClss = CType(TxtClass.Text, Integer)
+        lngClss = CType(Val(TxtClass.Text), Integer)
 
         prgBar.Visible = True
 

@@ -67,7 +67,9 @@ Public Class mFrm商品抽出一覧
 #Region "フォーム処理"
 
     Private Sub mfrm商品抽出一覧_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
-        gDBTable.Dispose()
+        If gblnDBOpen = True Then gobjCommDB.mcnnMate.Close()
+        '読込み前に閉じた時 (開始や項目定義の失敗) は表がまだ無い
+        If gDBTable IsNot Nothing Then gDBTable.Dispose()
     End Sub
 
     Private Sub mfrm商品抽出一覧_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
@@ -866,7 +868,7 @@ Public Class mFrm商品抽出一覧
             gPrintDBTable = New DataTable   'シートをクリア
             frmA一覧PRT.ShowDialog()
             gPrintDBTable = Nothing
-            frmA一覧PRT = Nothing
+            frmA一覧PRT.Dispose()
 
         ElseIf e = 6 Then '送信
             Call SubSELECTION_Syori()
@@ -874,7 +876,7 @@ Public Class mFrm商品抽出一覧
             gPrintDBTable = New DataTable   'シートをクリア
             frmA一覧PRT.ShowDialog()
             gPrintDBTable = Nothing
-            frmA一覧PRT = Nothing
+            frmA一覧PRT.Dispose()
 
         ElseIf e = 7 Then 'PDF
             Call SubSELECTION_Syori()
@@ -884,7 +886,7 @@ Public Class mFrm商品抽出一覧
                 gintPrintType = 3
                 frmA一覧PRT.ShowDialog()
                 gPrintDBTable = Nothing
-                frmA一覧PRT = Nothing
+                frmA一覧PRT.Dispose()
             End If
 
         ElseIf e = 8 Then
@@ -922,7 +924,7 @@ Public Class mFrm商品抽出一覧
                 blnShownFlag = True
                 Call SubSyohn_Get()
             End If
-            LYOHO_frm = Nothing
+            LYOHO_frm.Dispose()
             Call CntFP.cntsubFP_Disp(1)
 
         ElseIf e = 22 Then
@@ -933,7 +935,7 @@ Public Class mFrm商品抽出一覧
                 blnShownFlag = True
                 Call SubSyohn_Get()
             End If
-            classfrm = Nothing
+            classfrm.Dispose()
             Call CntFP.cntsubFP_Disp(1)
 
         End If
@@ -954,9 +956,11 @@ Public Class mFrm商品抽出一覧
 
 
         intCnt = 0
+        '対象の印を変えた現在行の編集を確定する (帳票は確定した値で行を写す)
+        Me.BindingContext(gDBTable).EndCurrentEdit()
 
         For intR = 0 To gDBTable.Rows.Count - 1
-            row = gDBTable.Rows(intR)
+            row = CType(dgvBody.Rows(intR).DataBoundItem, DataRowView).Row
             If dgvBody.Rows(intR).Selected = True Then
                 row("SEL") = True
             End If
@@ -997,11 +1001,11 @@ Public Class mFrm商品抽出一覧
             End If
         End With
 
-        Dim srReader As StreamReader = New StreamReader(mstrXml項目定義_File, Shift_JIS)
+        Dim srReader As StreamReader = Nothing
 
         Dim local_mac_list As XmlData = Nothing
         Try
-
+            srReader = New StreamReader(mstrXml項目定義_File, Shift_JIS)
 
             mXml項目定義 = CType(serializer.Deserialize(srReader), XmlData)
             srReader.Close()
@@ -1014,7 +1018,7 @@ Public Class mFrm商品抽出一覧
                 If .FncGET_MSG(90, 90) = True Then MsgBox(.mstrMsg_1)
             End With
 
-            srReader.Close()
+            If srReader IsNot Nothing Then srReader.Close()
 
             Me.Close()
         End Try
@@ -1914,8 +1918,6 @@ ERR_EXIT:
         strSQLset = strSQLset & "FROM SYOHN K " & vbCrLf
 
         strSQLset = strSQLset & "   WHERE K.KAISYA=" & gintIni会社 & vbCrLf
-        strSQLset = strSQLset & "  AND TENPO = 1 "
-        strSQLset = strSQLset & "  AND BUMON = 100 "
         strSQLset = strSQLset & "ORDER BY 1,2 "
 
         FncMakeSQL_ALL = strSQLset

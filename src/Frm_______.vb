@@ -124,8 +124,8 @@ Public Class Frmﾚﾎﾟｰﾄ設定
         str確定メッセージ１ = "レポートコード設定を確定してもよいですか？"
         str処理名 = ",レポートコード設定"
 
-        ' TxtReport starts as "0" and takes at most 4 characters, so this fits in an Integer.
-        intRePot = CInt(TxtReport.Text)
+        ' TxtReport starts as "0" and takes at most 4 digits; an emptied box counts as that 0.
+        intRePot = CInt(Val(TxtReport.Text))
 
         intRet = MessageBox.Show(str確認メッセージ & vbNewLine & vbNewLine & _
                                  str確認メッセージ2 & vbNewLine & vbNewLine & _
@@ -161,6 +161,7 @@ Public Class Frmﾚﾎﾟｰﾄ設定
 
                 End If
             Else
+                mtrnOracle.Rollback()
                 gobjCommDB.psbログ出力("抽出一覧" & str処理名 & ",確定処理はエラー終了しました。")
             End If
         End If
@@ -189,7 +190,7 @@ Public Class Frmﾚﾎﾟｰﾄ設定
         Dim drRow As DataRow = Nothing
 
         intRowMax = gDBTable.Rows.Count - 1
-        intRePot = CInt(TxtReport.Text)
+        intRePot = CInt(Val(TxtReport.Text))
         strSQL = ""
 
         '件数マックス値

@@ -16,10 +16,9 @@ Public Class mFrmRptPrint
 #Region "フォームの表示設定"
 
     ''' <summary>
-    ''' Runs on every invalidation, not only at load. Form size, viewer size and zoom are reset from
-    ''' gobj画面 each time, so a zoom chosen in the viewer returns to PdecZoom.
+    ''' Runs once at load, so a later move of the window or a zoom chosen in the viewer stays.
     ''' </summary>
-    Private Sub mFrmRptPrint_Invalidated(sender As Object, e As System.Windows.Forms.InvalidateEventArgs) Handles Me.Invalidated
+    Private Sub mFrmRptPrint_Load(sender As Object, e As System.EventArgs) Handles MyBase.Load
         With gobj画面
             .Pint画面解像度 = CInt(gobjCommDB.Xml初期設定.Xml画面解像度)
             .sub画面Check()

@@ -9,13 +9,13 @@ Public Class Test02_一覧の操作
     Private Shared mstrAll() As String = {"1:1001", "1:1002", "1:1003", "1:1004", "2:2001"}
 
     <Fact>
-    Public Sub 組無しは店舗1部門100の全商品()
+    Public Sub 組無しは全商品()
         Dim strRows As String = ""
         subShowDialog(fnc一覧_New(mobjCommDB), fnc表示後(Sub(f)
                                                            strRows = fnc行(f)
                                                            f.Close()
                                                        End Sub))
-        Assert.Equal("1:1001,1:1002,1:1005", strRows)
+        Assert.Equal("1:1001,1:1002,1:1003,1:1004,1:1005,2:1001,2:2001", strRows)
     End Sub
 
     '千件を超える組 (店舗 1 の商品 100001～101100)
@@ -92,7 +92,12 @@ Public Class Test02_一覧の操作
                                  subKey(f, Keys.F10)
                                  lstCount.Add(f.lbl対象.Text & ":" & f.dbTable.Compute("SUM(SEL)", ""))
                                  subKey(f, Keys.F11)
-                                 f.dgvBody.Rows(3).Selected = True
+                                 '商品の見出しを 2 度押して降順に並べ、2 行目 (1:1004) を選ぶ
+                                 For intI As Integer = 1 To 2
+                                     subInvoke(f.dgvBody, "OnColumnHeaderMouseClick", New DataGridViewCellMouseEventArgs(f.dgvBody.Columns("商品").Index, -1, 0, 0, New MouseEventArgs(MouseButtons.Left, 1, 0, 0, 0)))
+                                 Next
+                                 f.dgvBody.ClearSelection()
+                                 f.dgvBody.Rows(1).Selected = True
                                  subKey(f, Keys.F8)
                              End Sub),
                       fncFileDialog_応答(Nothing),
@@ -151,6 +156,20 @@ Public Class Test02_一覧の操作
                                  f.Close()
                              End Sub))
         Assert.Equal({"ラベル印:1", "ﾚﾎｰﾄ設定", "対象商品は、5 です。", "ラベル印"}, lstKey)
+    End Sub
+
+    <Fact>
+    Public Sub 項目定義ファイルが無ければメッセージ90で閉じる()
+        Dim lstMsg As New List(Of String)
+        Dim frm As mFrm商品抽出一覧 = fnc一覧_New(mobjCommDB, mstrAll)
+        frm.項目定義_File = "無い"
+        Try
+            subShowDialog(frm, fncMsgBox_応答(lstMsg, DialogResult.OK))
+        Finally
+            frm.項目定義_File = ""
+        End Try
+        Assert.Equal({"項目定義ファイルが読めませんでした。"}, lstMsg)
+        Assert.False(frm.Visible)
     End Sub
 
     <Fact>

@@ -43,6 +43,11 @@ Public Class Test03_帳票
                                  frmRpt = f
                                  strPage = fncPage_Text(f)
                                  Assert.Equal(1, f.Viewer1.ReportViewer.CurrentPage)
+                                 '倍率は開いた時に設定から決まり、その後に選んだ倍率は描き直しても残る
+                                 Assert.Equal(CSng(gobj画面.PdecZoom), f.Viewer1.ReportViewer.Zoom)
+                                 f.Viewer1.ReportViewer.Zoom = 2
+                                 f.Refresh()
+                                 Assert.Equal(2.0F, f.Viewer1.ReportViewer.Zoom)
                                  subKey(f.Viewer1, Keys.F1)
                              End Sub),
                       fnc表示後(Sub(f) f.Close()))
@@ -51,6 +56,23 @@ Public Class Test03_帳票
         Assert.Contains("P 1 / 1", strPage)
         Assert.Equal("緑茶,ボールペン,ヨーグルト,牛乳", fnc語順(strPage, mstrNames))
         Assert.Matches("商品抽出リストプレビュー ,文書管理連番 :\d{8},担当者 : 000000000001" & vbCrLf & "$", IO.File.ReadAllText(mstrLOG, Text.Encoding.GetEncoding("Shift_JIS")))
+    End Sub
+
+    <Fact>
+    Public Sub 全対外の後に選んだ行だけを表示する()
+        Dim strPage As String = ""
+        subShowDialog(fnc一覧_New(mobjCommDB, "1:1002", "1:1003"),
+                      fnc表示後(Sub(f)
+                                 subKey(f, Keys.F11)
+                                 f.dgvBody.Rows(1).Selected = True
+                                 subKey(f, Keys.F5)
+                             End Sub),
+                      fnc表示中(Sub(f)
+                                 strPage = fncPage_Text(f)
+                                 subKey(f.Viewer1, Keys.F1)
+                             End Sub),
+                      fnc表示後(Sub(f) f.Close()))
+        Assert.Equal("緑茶", fnc語順(strPage, mstrNames))
     End Sub
 
     <Fact>

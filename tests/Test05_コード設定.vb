@@ -71,6 +71,61 @@ Public Class Test05_コード設定
     End Sub
 
     <Fact>
+    Public Sub ﾚﾎｰﾄ設定で書けない商品があれば全部戻し_もう一度実行できる()
+        Dim lstMsg As New List(Of String)
+        Dim blnOpen As Boolean
+        subShowDialog(fnc一覧(), fnc表示後(Sub(f)
+                                            '一覧を出した後、他の端末が 2:1001 を消した
+                                            fncSQL("DELETE FROM SYOHN WHERE TENPO = 2 AND CD = 1001")
+                                            subShiftKey(f, Keys.F9)
+                                        End Sub),
+                      fnc手順(Of Frmﾚﾎﾟｰﾄ設定)(Function(f) f.lblMemo.Text <> "",
+                                            Sub(f)
+                                                f.TxtReport.Text = "77"
+                                                subKey(f, Keys.F12)
+                                            End Sub),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fnc手順(Of Frmﾚﾎﾟｰﾄ設定)(Function(f) fncMsgBox() Is Nothing, Sub(f) subKey(f, Keys.F12)),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fnc手順(Of Frmﾚﾎﾟｰﾄ設定)(Function(f) fncMsgBox() Is Nothing,
+                                            Sub(f)
+                                                blnOpen = f.Visible
+                                                f.cmdExit.PerformClick()
+                                            End Sub),
+                      fnc表示後(Sub(f) f.Close()))
+        Assert.True(blnOpen)
+        Assert.Equal(2, lstMsg.Count)
+        Assert.Equal(",0,0", fnc状態("REPOT", 77))
+    End Sub
+
+    '空にしたコードの箱は、始めの 0 として設定する
+    <Fact>
+    Public Sub 空のコードは0を設定する()
+        Dim lstMsg As New List(Of String)
+        subShowDialog(fnc一覧(), fnc表示後(Sub(f) subShiftKey(f, Keys.F9)),
+                      fnc手順(Of Frmﾚﾎﾟｰﾄ設定)(Function(f) f.lblMemo.Text <> "",
+                                            Sub(f)
+                                                f.TxtReport.Text = ""
+                                                subKey(f, Keys.F12)
+                                            End Sub),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fnc表示後(Sub(f) subShiftKey(f, Keys.F10)),
+                      fnc手順(Of Frmｸﾗｽ設定)(Function(f) f.lblMemo.Text <> "",
+                                          Sub(f)
+                                              f.TxtClass.Text = ""
+                                              f.cmdSelect.PerformClick()
+                                          End Sub),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fncMsgBox_応答(lstMsg, DialogResult.Yes),
+                      fnc手順(Of mFrm商品抽出一覧)(Function(f) fnc画面(Of Frmｸﾗｽ設定)() Is Nothing AndAlso f.lbl抽出.Text <> "",
+                                              Sub(f) f.Close()))
+        Assert.Equal(4, lstMsg.Count)
+        Assert.Equal("1:1003,2:1001,4,4", fnc状態("REPOT", 0))
+        Assert.Equal("1:1003,2:1001,4,4", fnc状態("CLASS", 0))
+    End Sub
+
+    <Fact>
     Public Sub 対象が無ければ言って閉じる()
         Dim lstMsg As New List(Of String)
         subShowDialog(fnc一覧(), fnc表示後(Sub(f)
