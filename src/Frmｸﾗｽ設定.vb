@@ -3,7 +3,7 @@ Public Class Frmｸﾗｽ設定
     Public mblnOutFlag As Boolean = True
     Dim mtrnOracle As Oracle.DataAccess.Client.OracleTransaction
     Private mintSyori_Co As Integer
-    Private Sub Frmﾚﾎﾟｰﾄ設定_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub Frmｸﾗｽ設定_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         '***************************************************************************
         '機能      :初期表示処理
         '
@@ -53,7 +53,7 @@ Public Class Frmｸﾗｽ設定
     Private Sub cmdSelect_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmdSelect.Click
         subSyori_Main()
     End Sub
-    Private Sub Frmﾚﾎﾟｰﾄ設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
+    Private Sub Frmｸﾗｽ設定_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyDown
         Select Case e.KeyCode
             Case Keys.F1    '戻る
                 mblnOutFlag = False

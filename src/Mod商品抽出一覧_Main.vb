@@ -18,7 +18,7 @@ Module Mod商品抽出一覧_Main
     Public gintIni端末 As Int32
     Public gstrIni端末名称 As String
     Public glngIni担当者 As Int64
-    Public gintInt複数起動 As Integer
+    Public gintIni複数起動 As Integer
     Public gstrIniオラクル As String
     Public gstrIniCSV_READ_PATH As String
     Public gstrIniCSV_READ_PATHLast As String
@@ -71,7 +71,7 @@ Module Mod商品抽出一覧_Main
     ''' Replaced on each mFrmRptPrint load by a sorted copy of gDBTable. The old table is cleared
     ''' first.
     ''' </summary>
-    Public gPrintDBTable As DataTable '指定順に並び替えたデータを保持する家具
+    Public gPrintDBTable As DataTable '指定順に並び替えたデータを保持するテーブル
     Public gDMTable As DataTable
 
     ''' <summary>
@@ -191,7 +191,7 @@ Module Mod商品抽出一覧_Main
     Public Const C_レポート As Integer = 11
     Public Const C_品番 As Integer = 12
     Public Const C_カラー As Integer = 13
-    Public Const C_ザイズ As Integer = 14
+    Public Const C_サイズ As Integer = 14
     Public Const C_税売上 As Integer = 15
     Public Const C_税仕入 As Integer = 16
     Public Const C_委託 As Integer = 17

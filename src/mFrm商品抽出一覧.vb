@@ -116,7 +116,7 @@ Public Class mFrm商品抽出一覧
         gintIni端末 = CInt(gobjCommDB.Xml初期設定.Xml端末)
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
-        gintInt複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
+        gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
         gstrIniオラクル = CStr(gobjCommDB.Xml初期設定.Xmlオラクル)
         'ＣＳＶパス CSV Initial設定
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
@@ -369,7 +369,7 @@ Public Class mFrm商品抽出一覧
         If gblnSyohn_Multi = False Then
             Call SubSyohn_Get()
         Else
-            Call Fnc顧客マルチ抽出_main()
+            Call Fnc商品マルチ抽出_main()
 
         End If
         Call SubSyohn_Get()
@@ -397,7 +397,7 @@ Public Class mFrm商品抽出一覧
             Me.Refresh()
 
             If gintSYOHN_Max > 1000 Then
-                Call Fnc顧客複数抽出_main()
+                Call Fnc商品複数抽出_main()
 
             Else
                 If gintSYOHN_Max = 0 Then
@@ -546,7 +546,7 @@ Public Class mFrm商品抽出一覧
     '***********************************************************************************************************
     'キーアップイベント
     '***********************************************************************************************************
-    Private Sub FrmMt1003_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
+    Private Sub Frm商品抽出一覧_KeyUp(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles Me.KeyUp
         If e.KeyCode = Keys.ShiftKey Then
             Call CntFP.cntsubFP_Disp(1)
         End If
@@ -916,15 +916,15 @@ Public Class mFrm商品抽出一覧
             Call Sub画像作成()
 
         ElseIf e = 21 Then
-            Dim LYOHO_frm As Frmﾚﾎﾟｰﾄ設定
-            LYOHO_frm = New Frmﾚﾎﾟｰﾄ設定
+            Dim reportfrm As Frmﾚﾎﾟｰﾄ設定
+            reportfrm = New Frmﾚﾎﾟｰﾄ設定
 
-            LYOHO_frm.ShowDialog()
-            If LYOHO_frm.mblnOutFlag = True Then
+            reportfrm.ShowDialog()
+            If reportfrm.mblnOutFlag = True Then
                 blnShownFlag = True
                 Call SubSyohn_Get()
             End If
-            LYOHO_frm.Dispose()
+            reportfrm.Dispose()
             Call CntFP.cntsubFP_Disp(1)
 
         ElseIf e = 22 Then
@@ -1153,7 +1153,7 @@ Public Class mFrm商品抽出一覧
             End If
         End With
     End Sub
-    Private Function Fnc顧客マルチ抽出_main() As Boolean
+    Private Function Fnc商品マルチ抽出_main() As Boolean
         Dim blnRtn As Boolean = True
         Dim intEnd As Integer
         Dim intCnt As Integer
@@ -1348,7 +1348,7 @@ ERR_EXIT:
         frm = Nothing
 
     End Sub
-    Private Function Fnc顧客複数抽出_main() As Boolean
+    Private Function Fnc商品複数抽出_main() As Boolean
         Dim blnRtn As Boolean = True
         Dim intStart As Integer
         Dim intEnd As Integer
