@@ -149,7 +149,7 @@ Public Class Frmｸﾗｽ設定
             For intLim = 0 To 80
                 .mbln有効(intLim) = False
             Next
-            .mbln有効(10) = True
+            .mbln有効(C_クラス) = True
             .mintSyohnPR_Mode = 0
             ' The bar counts every row, selected or not. With 5 rows, Maximum is 5 and Value goes
             ' from 1 to 5.

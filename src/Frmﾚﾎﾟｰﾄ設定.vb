@@ -203,7 +203,7 @@ Public Class Frmﾚﾎﾟｰﾄ設定
             For intIndex = 0 To 80
                 .mbln有効(intIndex) = False
             Next
-            .mbln有効(11) = True
+            .mbln有効(C_レポート) = True
             .mintSyohnPR_Mode = 0
         End With
         ' Maximum equals the row count, so Value runs 1 to Maximum; with 5 rows it goes 1, 2, 3,

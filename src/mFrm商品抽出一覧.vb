@@ -666,7 +666,7 @@ Public Class mFrm商品抽出一覧
             End If
             If mudt項目情報(intI).intFlag = 2 Then
                 Select Case intI
-                    Case 2, 8, 9, 31
+                    Case C_店舗, C_部門, C_メーカー, C_仕入先
                         strPrintCode = strPrintCode & Replace(mudt項目情報(intI).strName, "*", "") & "名称" & ","
                 End Select
 
@@ -745,13 +745,13 @@ Public Class mFrm商品抽出一覧
                         strPrintCode = strPrintCode & CStr(row(intI).ToString) & ","
                 End Select
                 Select Case Fnc項目情報_intFlag_Chk(intI)
-                    Case 2
+                    Case C_店舗
                         strPrintCode = strPrintCode & gFncTenpo_Nm_Get(CInt(row(intI))) & ","
-                    Case 8
+                    Case C_部門
                         strPrintCode = strPrintCode & gFncBumon_Nm_Get(CInt(row(intI))) & ","
-                    Case 9
+                    Case C_メーカー
                         strPrintCode = strPrintCode & gFncMaker_Nm_Get(CInt(row(intI))) & ","
-                    Case 31
+                    Case C_仕入先
                         strPrintCode = strPrintCode & gFncSiire_Nm_Get(CInt(row(intI))) & ","
                 End Select
 
@@ -855,14 +855,14 @@ Public Class mFrm商品抽出一覧
         CntFP.mcntFPintPbar(0) = 0 'intSR - intSL + 1
         Call CntFP.cntsubFP_Disp(6)
 
-        If e = 1 Then
+        If e = F戻る Then
             If gblnDBOpen = True Then
                 gobjCommDB.mcnnMate.Close()
             End If
             Me.DialogResult = DialogResult.Cancel
             Me.Close()
 
-        ElseIf e = 5 Then '表示
+        ElseIf e = F印刷 Then '表示
             Call SubSELECTION_Syori()
             gintPrintType = 1
             gPrintDBTable = New DataTable   'シートをクリア
@@ -870,7 +870,7 @@ Public Class mFrm商品抽出一覧
             gPrintDBTable = Nothing
             frmA一覧PRT.Dispose()
 
-        ElseIf e = 6 Then '送信
+        ElseIf e = F即印刷 Then '即印字
             Call SubSELECTION_Syori()
             gintPrintType = 2
             gPrintDBTable = New DataTable   'シートをクリア
@@ -878,7 +878,7 @@ Public Class mFrm商品抽出一覧
             gPrintDBTable = Nothing
             frmA一覧PRT.Dispose()
 
-        ElseIf e = 7 Then 'PDF
+        ElseIf e = FＰＤＦ Then 'PDF
             Call SubSELECTION_Syori()
             intRtn = subPDFFile_Out()
             If intRtn = 0 Then
@@ -889,30 +889,30 @@ Public Class mFrm商品抽出一覧
                 frmA一覧PRT.Dispose()
             End If
 
-        ElseIf e = 8 Then
+        ElseIf e = FＣＳＶ Then
             Call SubSELECTION_Syori()
 
             gPrintDBTable = New DataTable   'シートをクリア
             Call subＣＳＶ書出処理()
             gPrintDBTable = Nothing
-        ElseIf e = 9 Then
+        ElseIf e = FLABEL印刷 Then
             Call SubSELECTION_Syori()
             gDMTable = New DataTable   'シートをクリア
             Call subLABEL出力処理()
             gPrintDBTable = Nothing
-        ElseIf e = 10 Then
+        ElseIf e = F全対象 Then
             gDBTable.Columns("SEL").ReadOnly = False
             For intI = 0 To Me.dgvBody.RowCount - 1
                 Me.dgvBody.Rows(intI).Cells("対象").Value = True
             Next
             Me.lbl対象.Text = Me.lbl抽出.Text
-        ElseIf e = 11 Then
+        ElseIf e = F全対外 Then
             gDBTable.Columns("SEL").ReadOnly = False
             For intI = 0 To Me.dgvBody.RowCount - 1
                 Me.dgvBody.Rows(intI).Cells("対象").Value = False
             Next
             Me.lbl対象.Text = "0"
-        ElseIf e = 4 Then
+        ElseIf e = F画像 Then
             Call Sub画像作成()
 
         ElseIf e = 21 Then
@@ -1576,7 +1576,7 @@ ERR_EXIT:
 
         intC = 1
         If gintSyohnTenpoLock = 1 Then
-            mudt項目情報(2).Visible = False
+            mudt項目情報(C_店舗).Visible = False
         End If
 
         For intF = 2 To UBound(mudt項目情報)
