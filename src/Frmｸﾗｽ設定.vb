@@ -69,7 +69,6 @@ Public Class Frmｸﾗｽ設定
         '
         '返り値    :なし
         '***************************************************************************
-        Dim ret As Boolean = True
         Dim ret1 As DialogResult
         Dim lngClss As Integer
         Dim tempMsg1 As String
@@ -115,7 +114,6 @@ Public Class Frmｸﾗｽ設定
                     gobjCommDB.psbログ出力("抽出一覧" & tempMsg6 & ",確定処理はユーザーキャンセルされました。")
                     ' On cancel or error the form stays open, so the user can change the class and
                     ' run again.
-                    ret = False
                 End If
             Else
                 'ロールバック処理
@@ -177,7 +175,7 @@ Public Class Frmｸﾗｽ設定
                     .mudtSYOHN(0).mintKAISYA = gintIni会社
                     .mudtSYOHN(0).mintTENPO = CType(dtrTarget("TENPO"), Integer)
                     .mudtSYOHN(0).mlngCD = CType(dtrTarget("CD"), Long)
-                    .mudtSYOHN(0).mintCLASS = CType(lngClss, Integer)
+                    .mudtSYOHN(0).mintCLASS = lngClss
 
                     .mudtSYOHN(0).mintTNMTNO = gintIni端末
                     .mudtSYOHN(0).mstrPGMID = "抽出一覧"

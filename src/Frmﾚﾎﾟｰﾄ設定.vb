@@ -108,7 +108,6 @@ Public Class Frmﾚﾎﾟｰﾄ設定
     '-------------------------------------------------------------------------------
     Private Sub subSyori_Main()
 
-        Dim intSwXX As Boolean = True
         Dim intRePot As Integer
         Dim intRet As DialogResult
 
@@ -157,7 +156,6 @@ Public Class Frmﾚﾎﾟｰﾄ設定
                 Else
                     mtrnOracle.Rollback()
                     gobjCommDB.psbログ出力("抽出一覧" & str処理名 & ",確定処理はユーザーキャンセルされました。")
-                    intSwXX = False
 
                 End If
             Else

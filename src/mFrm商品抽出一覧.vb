@@ -117,7 +117,7 @@ Public Class mFrm商品抽出一覧
         gstrIni端末名称 = gobjCommDB.Xml初期設定.Xml端末名称
         glngIni担当者 = CLng(gobjCommDB.Xml初期設定.Xml担当者)
         gintIni複数起動 = CInt(gobjCommDB.Xml初期設定.Xml複数起動)
-        gstrIniオラクル = CStr(gobjCommDB.Xml初期設定.Xmlオラクル)
+        gstrIniオラクル = gobjCommDB.Xml初期設定.Xmlオラクル
         'ＣＳＶパス CSV Initial設定
         gstrIniCSV_READ_PATH = gobjCommDB.Xml初期設定.XmlCSV_READ_PATH
         gstrIniCSV_READ_PATHLast = gobjCommDB.Xml初期設定.XmlCSV_READ_PATHLast
@@ -351,7 +351,6 @@ Public Class mFrm商品抽出一覧
     'データ抽出処理（と）表示処理
     '***********************************************************************************************************
     Private Sub mfrm商品抽出一覧_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Shown
-        Dim strSQL As String = Nothing
 
         gobjTenpo.mcnnMate = gobjCommDB.mcnnMate
         gobjTenpo.mobjcommDB = gobjCommDB
@@ -429,21 +428,17 @@ Public Class mFrm商品抽出一覧
     'データをつめる処理
     '***********************************************************************************************************
     Private Function fcGet_Exec(ByVal strSQL As String) As Boolean
-        Dim blnGetDBFlag As Boolean = False
-        Dim dblRecCnt As Decimal = 0.0
-        Dim intR As Integer, intC As Integer, intF As Integer
+        Dim intR As Integer, intC As Integer
         Dim intTenpo As Integer
         Dim lngSyohn As Long
         Dim dbTableTemp As System.Data.DataTable
-        Dim ArrayItemValue(1) As Object
         Dim row As System.Data.DataRow
-        Dim strSortTarget As String, strMidasi As String
+        Dim strMidasi As String
         Dim mdv0 As DataView = gDBTable.DefaultView
 
         Call Me.Refresh()
         'データの読込み
         If fncSQL_EXEC("抽出一覧", strSQL) = True Then
-            dblRecCnt = gDBTable.Rows.Count
 
             If gDBTable.Rows.Count = 0 Then
                 gobjCommDB.FncGET_MSG(15, 0)
@@ -594,7 +589,6 @@ Public Class mFrm商品抽出一覧
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".CSV"
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFileName = gobjCommDB.mstrCSV_Write_File_Name
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0
                 gobjCommDB.FncGET_MSG(26, 0)
@@ -628,7 +622,6 @@ Public Class mFrm商品抽出一覧
 
     End Sub
     Private Function fncCSV_Write_Head() As Boolean
-        Dim intRtn As Boolean
         Dim strPrintCode As String
 
         strPrintCode = "商品抽出リスト" & vbCrLf
@@ -656,7 +649,6 @@ Public Class mFrm商品抽出一覧
         Dim strPrintCode As String
         Dim intI As Integer
         Dim blnRtn As Boolean
-        Dim blnRtn_result As Boolean = True
 
         strPrintCode = ""
 
@@ -692,31 +684,20 @@ Public Class mFrm商品抽出一覧
         '-------------------------------------
 
         Dim strPrintCode As String
-        Dim intI As Integer, intJ As Integer, intK As Integer
+        Dim intI As Integer
         Dim blnRtn As Boolean
-        Dim intCOUNT As Integer = 0
-        Dim i As Integer
 
         '項目文字数 for 全項目をチェックし、項目頭文字が、s値の時を拾う。
         Dim intCC As Integer
         intCC = gDBTable.Columns.Count
 
         Dim intCnt_All As Integer = gDBTable.Rows.Count - 1
-        Dim intCnt As Integer = 0
         Dim intNum As Integer
         Dim row As System.Data.DataRow
-        Dim strWork1 As String
-        Dim fmt_JyutyuDate As String
-        Dim fmt_UriSiharaiDate As String
         Dim strYouOff As String
         Dim strYouOn As String
 
-        Dim mSeishi As Integer = 0
-
         fncCSV_Write_Item = True
-
-        fmt_JyutyuDate = mudt項目情報(35).Format
-        fmt_UriSiharaiDate = mudt項目情報(34).Format
 
         strYouOff = Chr(34)
         strYouOn = Chr(34) & Chr(34)
@@ -737,12 +718,12 @@ Public Class mFrm商品抽出一覧
                 Select Case intI
                     Case 4, 5 '名称
                         If gintDoubleQuot = 1 Then
-                            strPrintCode = strPrintCode & Chr(34) & CStr(row(intI).ToString.Replace(strYouOff, strYouOn)) & Chr(34) & ","
+                            strPrintCode = strPrintCode & Chr(34) & row(intI).ToString.Replace(strYouOff, strYouOn) & Chr(34) & ","
                         Else
-                            strPrintCode = strPrintCode & CStr(row(intI).ToString) & ","
+                            strPrintCode = strPrintCode & row(intI).ToString & ","
                         End If
                     Case Else
-                        strPrintCode = strPrintCode & CStr(row(intI).ToString) & ","
+                        strPrintCode = strPrintCode & row(intI).ToString & ","
                 End Select
                 Select Case Fnc項目情報_intFlag_Chk(intI)
                     Case C_店舗
@@ -798,7 +779,6 @@ Public Class mFrm商品抽出一覧
     '********************************************************************************
 
     Private Function subPDFFile_Out() As Integer
-        Dim intRtn As Integer
 
         '書込み用ＰＤＦファイル名の取り込み
         gobjCommDB.mstrCSV_Write_Title = Replace(Replace(gHeaderTitle, "　", ""), " ", "") & "ＰＤＦ書出し"
@@ -808,7 +788,6 @@ Public Class mFrm商品抽出一覧
         gobjCommDB.mstrCSV_Write_Filter_Chk = ".PDF"
         gobjCommDB.pfcCSV_Write_Main()
 
-        Dim strFileName = gobjCommDB.mstrCSV_Write_File_Name
         Select Case gobjCommDB.mintCSV_Write_Status
             Case 0
                 With gobjCommDB
@@ -848,7 +827,6 @@ Public Class mFrm商品抽出一覧
     '**********************************************************************************
     Private Sub CntFP_cntFkey_Down(ByVal e As Integer) Handles CntFP.cntFkey_Down
 
-        Dim intC As Integer
         Dim frmA一覧PRT As New mFrmRptPrint
         Dim intI As Integer
         Dim intRtn As Integer
@@ -980,7 +958,6 @@ Public Class mFrm商品抽出一覧
     '********************************************************************************
 
     Private Sub subXml_抽出項目定義_Read()
-        Dim strWork As String
         Dim strFileName As String
 
         If gstr項目定義_File = "" Then
@@ -1003,7 +980,6 @@ Public Class mFrm商品抽出一覧
 
         Dim srReader As StreamReader = Nothing
 
-        Dim local_mac_list As XmlData = Nothing
         Try
             srReader = New StreamReader(mstrXml項目定義_File, Shift_JIS)
 
@@ -1214,14 +1190,9 @@ ERR_EXIT:
     End Function
 
     Function FncMakeSQL_マルチ抽出(ByVal intI As Integer) As String
-        Dim FncMakeSQL As String = ""
         Dim strSQLset As String = ""
-        Dim strEigyo As String = ""
-        Dim strSQLOrder As String = ""
         Dim InsFlag As Boolean = True
-        Dim blnE As Boolean = True
         Dim strWork As String = ""
-        Dim strWork1 As String = ""
 
         strWork = "( K.CD = " & Format(glngSYOHN(intI), "0") & " AND K.TENPO = " & Format(gintTENPO_S(intI), "0") & " ) "
 
@@ -1265,11 +1236,8 @@ ERR_EXIT:
 
     End Function
     Function FncSQL_EXEC_マルチ抽出(ByVal strPROGID As String, ByVal strSQL As String) As Boolean
-        Dim cmdTemp As OracleCommand
         Dim blnRtn As Boolean = False
         Dim rd As OracleDataReader = Nothing
-
-        Dim intI As Integer = 0
 
         Try
             With gcmdMate
@@ -1288,19 +1256,9 @@ ERR_EXIT:
     End Function
     Private Sub Sub画像作成()
         Dim intR As Integer
-        Dim blnSelect As Boolean
         Dim rec As Integer = 0
-        blnSelect = False
 
-        Dim intCnt_All As Integer = 0
-        Dim intCnt As Integer = 0
-        Dim intNum As Integer
         Dim row As System.Data.DataRow
-
-        Dim strYouOn As String
-        strYouOn = Chr(34) & Chr(34)
-
-        Dim blnRtn As Boolean = True
 
         For intR = 0 To gDBTable.Rows.Count - 1
             row = gDBTable.Rows(intR)
@@ -1318,7 +1276,6 @@ ERR_EXIT:
     End Sub
     Private Sub Sub画像作成_Go()
         Dim intI As Integer
-        Dim test As String
         Dim rec As Integer = 0
 
         Dim frm As Frm画像demo.mFrm画像Demo
@@ -1387,15 +1344,10 @@ ERR_EXIT:
         Return blnRtn
     End Function
     Function FncMakeSQL_複数抽出(ByVal intStart As Integer, ByVal intEnd As Integer) As String
-        Dim FncMakeSQL As String = ""
         Dim strSQLset As String = ""
-        Dim strEigyo As String = ""
-        Dim strSQLOrder As String = ""
         Dim InsFlag As Boolean = True
-        Dim blnE As Boolean = True
         Dim intC As Integer
         Dim strWork As String = ""
-        Dim strWork1 As String = ""
 
         For intC = intStart To intEnd
             If intStart = intC Then
@@ -1445,20 +1397,16 @@ ERR_EXIT:
 
     End Function
     Private Function Fnc複数抽出_表示() As Boolean
-        Dim blnDBFlag As Boolean = False
-        Dim dblRecCnt As Decimal = 0.0
-        Dim intR As Integer, intC As Integer, intF As Integer
+        Dim intR As Integer, intC As Integer
         Dim intTenpo As Integer
         Dim lngSyohn As Long
         Dim dbTableTemp As System.Data.DataTable
-        Dim ArrayItemValue(1) As Object
         Dim row As System.Data.DataRow
-        Dim strSortTarget As String, strMidasi As String
+        Dim strMidasi As String
         Dim mdv0 As DataView = gDBTable.DefaultView
 
         Me.Refresh()
         dgvBody.Visible = False
-        dblRecCnt = gDBTable.Rows.Count
 
         If gDBTable.Rows.Count = 0 Then
             gobjCommDB.FncGET_MSG(15, 0)
@@ -1527,10 +1475,8 @@ ERR_EXIT:
 
     End Function
     Function FncSQL_EXEC_複数抽出(ByVal strPROGID As String, ByVal strSQL As String) As Boolean
-        Dim cmdTemp As OracleCommand
         Dim blnRtn As Boolean = False
         Dim rd As OracleDataReader
-        Dim intI As Integer = 0
 
         Try
 
@@ -1801,28 +1747,18 @@ ERR_EXIT:
 
     Private Function subMakeSQL() As String
 
-        Dim strBody As String = ""
-
-        strBody = FncMakeSQL_MODE_1()
-
-        Return strBody
+        Return FncMakeSQL_MODE_1()
     End Function
 
     Public Function FncMakeSQL_MODE_0() As String
-        Dim FncMakeSQL As String = Nothing
-        Return FncMakeSQL
+        Return Nothing
     End Function
     Public Function FncMakeSQL_MODE_1() As String
-        Dim FncMakeSQL As String = ""
         Dim strSQLset As String = ""
-        Dim strSQLOrder As String = ""
         Dim InsFlag As Boolean = True
-        Dim blnE As Boolean = True
         Dim intC As Integer
 
         Dim strWork As String = ""
-        Dim strWork1 As String = ""
-        Dim ArrayProduct() As String
 
 
         For intC = 0 To gintSYOHN_Max
@@ -1874,16 +1810,9 @@ ERR_EXIT:
 
     End Function
     Public Function FncMakeSQL_ALL() As String
-        Dim FncMakeSQL As String = ""
         Dim strSQLset As String = ""
-        Dim strSQLOrder As String = ""
         Dim InsFlag As Boolean = True
-        Dim blnE As Boolean = True
         Dim intC As Integer
-
-        Dim strWork As String = ""
-        Dim strWork1 As String = ""
-
 
         strSQLset = "SELECT "
         strSQLset = strSQLset & "1 AS SEL,"
@@ -1924,7 +1853,6 @@ ERR_EXIT:
 
     End Function
     Public Function fncSQL_EXEC(ByVal strPROGID As String, ByVal strSQL As String) As Boolean
-        Dim cmdTemp As OracleCommand
         Dim blnRtn As Boolean = False
         Dim rd As OracleDataReader
 
@@ -1943,7 +1871,6 @@ ERR_EXIT:
         Return blnRtn
     End Function
     Private Sub StoreProductOrderRadio_CheckedChanged(sender As Object, e As EventArgs) Handles StoreProductOrderRadio.CheckedChanged
-        Dim col0 As New DataGridViewColumn
         Dim dbTableTemp As DataTable
         Dim strMidasi As String
         Dim mdv0 As DataView
